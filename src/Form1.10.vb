@@ -177,7 +177,7 @@ Partial Public Class Form1
                         Catch ex As Exception
                             LOG_Zapisz_do_LOGu("Błąd! (Dodaj_PK - Redukuj_Pamie) => " & ex.Message)
                         End Try
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         zmnaij_licznk_sesji = 0
                     End If
 

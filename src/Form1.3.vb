@@ -219,7 +219,7 @@ Partial Public Class Form1
                             CheckBox_EditOnGrid,,,,
                             CheckBox_AutoSzukanie,
                             Button_Odswiez,
-                            , , , ,,,,
+                            , , , ,,,,,
                             "JK_JPK_KR_Dzienniki",
                             " 1 = 0 ")
         JK_JPK_KR_Module.JKDGV_Dzienniki.Dodaj_Control_Do_EnabledAfterCheck(Button_Dziennik_Wykonaj)
@@ -306,7 +306,7 @@ Partial Public Class Form1
         JK_JPK_KR_Module.JKDGV_OiS = New JKDGV_Class(DGV_OiS, Kol_Nag_DGV_OiS,
                             CheckBox_EditOnGrid, , , ,
                             CheckBox_AutoSzukanie, Button_Odswiez,
-                            , , , ,,,,
+                            , , , ,,,,,
                             "JK_JPK_KR_OiS", " 1 = 0 ", "Numer_Konta")
         JK_JPK_KR_Module.JKDGV_OiS.Dodaj_Control_Do_EnabledAfterCheck(Button_OiS_Wykonaj)
         JK_JPK_KR_Module.JKDGV_OiS.Dodaj_Control_Do_EnabledAfterCheck(Button_OiS_Symbol)
@@ -398,7 +398,7 @@ Partial Public Class Form1
         JK_JPK_KR_Module.JKDGV_ZK_Nag = New JKDGV_Class(DGV_ZK_Nag, Kol_Nag_DGV_ZK_Nag,
                             CheckBox_EditOnGrid, , , ,
                             CheckBox_AutoSzukanie, Button_Odswiez,
-                            True, , , ,,,,
+                            True, , , ,,,,,
                             "JK_JPK_KR_ZK_Nag", " 1 = 0 ",,
                             False
                             )
@@ -503,7 +503,7 @@ Partial Public Class Form1
                             CheckBox_EditOnGrid,
                             Button_ZK_Filtruj, Button_ZK_FiltrujKasuj, TextBox_ZK_Szukaj,
                             CheckBox_AutoSzukanie, Button_ZK_Odswiez,
-                            True, , , ,,,,
+                            True, , , ,,,,,
                             "JK_JPK_KR_ZK", " 1 = 0 "
                             )
         Application.DoEvents()
