@@ -46,7 +46,7 @@ Public Module Serwer
                     Dim Jest As Object = Zapytanie.ExecuteScalar()
                     If Jest Is Nothing Then Utworz_Baze(Glowna, Baza)
                 End If
-                Call New NpgsqlCommand("CREATE SCHEMA IF NOT EXISTS sys; CREATE OR REPLACE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres'", Glowna).ExecuteNonQuery()
+                Call New NpgsqlCommand("CREATE TABLE IF NOT EXISTS public.jk_pisownia (nazwa text PRIMARY KEY, pisownia text); CREATE SCHEMA IF NOT EXISTS sys; CREATE OR REPLACE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres'", Glowna).ExecuteNonQuery()
             End Using
         End SyncLock
         Dim Polaczenie As New NpgsqlConnection(Polaczenie_Pg(Baza))
