@@ -5,6 +5,7 @@ INSERT INTO CDN.OkresyObrach (OOb_Symbol, OOb_Opis) VALUES ('2026', 'Rok obrachu
 INSERT INTO CDN.Dzienniki (Dzi_OObId, Dzi_Symbol, Dzi_Nazwa) VALUES (1, 'BANK', 'Dziennik bankowy'), (1, 'KASA', 'Dziennik kasowy'),
     (2, 'BANK', 'Dziennik bankowy'), (2, 'KASA', 'Dziennik kasowy'), (2, 'ZAKUPY', 'Dziennik zakupów'), (2, 'PK', 'Polecenia księgowania');
 INSERT INTO CDN.WalNazwy (WNa_Symbol, WNa_Nazwa, WNa_Nieaktualizowana) VALUES ('PLN', 'złoty polski', 0), ('EUR', 'euro', 0), ('USD', 'dolar amerykański', 0);
+INSERT INTO CDN.WalKursy (WKu_Symbol, WKu_Data, WKu_Kurs) VALUES ('EUR', '2025-01-01', 4.2730), ('USD', '2025-01-01', 4.1012), ('EUR', '2026-01-01', 4.2150), ('USD', '2026-01-01', 3.6500);
 INSERT INTO CDN.TypyKursowWalut (Wku_WkuID, Wku_Nazwa) VALUES (-1, 'Nieokreślony'), (1, 'Średni NBP');
 INSERT INTO CDN.FormyPlatnosci (FPl_Nazwa, FPl_Termin) VALUES ('gotówka', 0), ('przelew', 14);
 INSERT INTO CDN.Kontrahenci (Knt_Kod, Knt_Nazwa1, Knt_Nipe, Knt_NipKraj, Knt_KodPocztowy, Knt_Miasto, Knt_Ulica, Knt_NrDomu, Knt_NrLokalu)

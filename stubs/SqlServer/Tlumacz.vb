@@ -211,6 +211,8 @@ Public Module Tlumacz
                     x.T = "jk_len"
                 ElseIf x.Jest("CHARINDEX") AndAlso Wywolanie Then
                     x.T = "jk_charindex"
+                ElseIf x.Jest("SCOPE_IDENTITY") AndAlso Wywolanie Then
+                    x.T = "lastval"
                 ElseIf x.Jest("GETDATE") AndAlso Wywolanie Then
                     x.T = "LOCALTIMESTAMP" : t.RemoveRange(i + 1, 2)
                 ElseIf x.Jest("CHAR") AndAlso Wywolanie AndAlso Not (i > 0 AndAlso t(i - 1).Jest("AS")) Then

@@ -1,0 +1,113 @@
+' Starts the program once for all tests as it starts itself: the application framework opens
+' Form1 (its default instance, which the modules drive) on a UI thread of its own. Tests act on
+' it through Invoke, and answer its modal dialogs from the test thread.
+Imports System.Threading
+Imports JK_Import_JPK_KR
+
+Public Class Program_Fixture
+    Implements IDisposable
+
+    Public Sub New()
+        Program.Uruchom()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+End Class
+
+<CollectionDefinition("Program")>
+Public Class Program_Kolekcja
+    Implements ICollectionFixture(Of Program_Fixture)
+End Class
+
+Public Module Program
+
+    Public Forma As Form1
+    Public ReadOnly Katalog_Danych As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dane")
+
+    Public Sub Uruchom()
+        If Forma IsNot Nothing Then Return
+        Dim Watek As New Thread(Sub() JK_Import_JPK_KR.My.MyProject.Application.Run(New String() {}))
+        Watek.SetApartmentState(ApartmentState.STA)
+        Watek.IsBackground = True
+        Watek.Start()
+        Dim Koniec As Date = Now.AddSeconds(120)
+        While Forma Is Nothing AndAlso Now < Koniec
+            Thread.Sleep(200)
+            Forma = Application.OpenForms.OfType(Of Form1).FirstOrDefault(Function(f) f.Visible)
+        End While
+        If Forma Is Nothing Then Throw New TimeoutException("Form1 się nie otworzył.")
+        ' Shown fills the grids and ends with this status
+        While Na_UI(Function() Forma.TSL_Status.Text) <> "Dane wczytane." AndAlso Now < Koniec
+            Thread.Sleep(200)
+        End While
+    End Sub
+
+    Public Function Na_UI(Of T)(f As Func(Of T)) As T
+        Return CType(Forma.Invoke(f), T)
+    End Function
+
+    Public Sub Na_UI(a As Action)
+        Forma.Invoke(a)
+    End Sub
+
+    ' Runs an action on the UI thread without waiting; Wait() on the result waits for it to end.
+    Public Function Bez_Czekania(a As Action) As Task
+        Dim Wynik As New TaskCompletionSource(Of Boolean)
+        Forma.BeginInvoke(Sub()
+                              Try
+                                  a()
+                                  Wynik.SetResult(True)
+                              Catch ex As Exception
+                                  Wynik.SetException(ex)
+                              End Try
+                          End Sub)
+        Return Wynik.Task
+    End Function
+
+    ' Clicks a button and answers the message boxes it shows with the given button captions, in order.
+    Public Sub Kliknij(Przycisk As Control, ParamArray Odpowiedzi As String())
+        Dim Zadanie As Task = Bez_Czekania(Sub() CType(Przycisk, Object).PerformClick())
+        For Each Odpowiedz In Odpowiedzi
+            Odpowiedz_W_Oknie("JK_Komunikat", Odpowiedz, Zadanie)
+        Next
+        If Not Zadanie.Wait(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("Kliknięcie nie skończyło się.")
+    End Sub
+
+    ' The text of the message box that is open now (waits for one).
+    Public Function Okno(Nazwa As String, Optional Zadanie As Task = Nothing) As Form
+        Dim Koniec As Date = Now.AddSeconds(60)
+        Do
+            Dim f As Form = Na_UI(Function() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Name = Nazwa AndAlso x.Visible))
+            If f IsNot Nothing Then Return f
+            If Zadanie IsNot Nothing AndAlso Zadanie.IsCompleted Then Throw New InvalidOperationException("Nie pokazano okna " & Nazwa)
+            Thread.Sleep(100)
+        Loop While Now < Koniec
+        Throw New TimeoutException("Nie pokazano okna " & Nazwa)
+    End Function
+
+    Public Komunikaty As New List(Of String)
+
+    Public Sub Odpowiedz_W_Oknie(Nazwa As String, Przycisk As String, Optional Zadanie As Task = Nothing)
+        Dim f As Form = Okno(Nazwa, Zadanie)
+        Na_UI(Sub()
+                  Komunikaty.Add(String.Join(" ", Kontrolki(f).OfType(Of Label).Select(Function(l) l.Text)))
+                  Kontrolki(f).OfType(Of Button).First(Function(b) b.Text = Przycisk).PerformClick()
+              End Sub)
+    End Sub
+
+    Public Function Kontrolki(Rodzic As Control) As IEnumerable(Of Control)
+        Return Rodzic.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Kontrolki(c)))
+    End Function
+
+    ' Lines of the status window of the last operation.
+    Public Function Status() As List(Of String)
+        Return Na_UI(Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "Form_Status").SelectMany(Function(f) Kontrolki(f).OfType(Of ListView).SelectMany(Function(l) l.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))).ToList)
+    End Function
+
+    ' A query on the company database, through the program's own connection.
+    Public Function Zapytanie(Sql As String) As DataTable
+        Return Na_UI(Function() JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader(Sql))
+    End Function
+
+End Module
