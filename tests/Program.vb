@@ -12,6 +12,7 @@ Public Class Program_Fixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Program.Zamknij()
     End Sub
 End Class
 
@@ -23,11 +24,16 @@ End Class
 Public Module Program
 
     Public Forma As Form1
+    Private Watek As Thread
     Public ReadOnly Katalog_Danych As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dane")
 
     Public Sub Uruchom()
         If Forma IsNot Nothing Then Return
-        Dim Watek As New Thread(Sub() JK_Import_JPK_KR.My.MyProject.Application.Run(New String() {}))
+        ' a second company: the SQL Server stand-in creates it from the Optima schema at first login
+        Using Druga As New SqlClient.SqlConnection("Data Source=" & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Serwer").ToString & ";Initial Catalog=CDN_Firma2;user id=sa;password=jk")
+            Druga.Open()
+        End Using
+        Watek = New Thread(Sub() JK_Import_JPK_KR.My.MyProject.Application.Run(New String() {}))
         Watek.SetApartmentState(ApartmentState.STA)
         Watek.IsBackground = True
         Watek.Start()
@@ -41,6 +47,13 @@ Public Module Program
         While Na_UI(Function() Forma.TSL_Status.Text) <> "Dane wczytane." AndAlso Now < Koniec
             Thread.Sleep(200)
         End While
+    End Sub
+
+    ' Closes the main window, which ends the program's UI thread.
+    Public Sub Zamknij()
+        If Forma Is Nothing Then Return
+        Bez_Czekania(Sub() Forma.Close())
+        Watek.Join(TimeSpan.FromSeconds(30))
     End Sub
 
     Public Function Na_UI(Of T)(f As Func(Of T)) As T
@@ -94,6 +107,40 @@ Public Module Program
                   Komunikaty.Add(String.Join(" ", Kontrolki(f).OfType(Of Label).Select(Function(l) l.Text)))
                   Kontrolki(f).OfType(Of Button).First(Function(b) b.Text = Przycisk).PerformClick()
               End Sub)
+    End Sub
+
+    ' Picks a file in the program's open-file dialog (Mono's dialog); Nothing cancels it.
+    Public Sub Wybierz_Plik(Sciezka As String, Optional Zadanie As Task = Nothing)
+        Dim f As Form = Okno_Typu("DialogForm", Zadanie)
+        Na_UI(Sub()
+                  If Sciezka IsNot Nothing Then Kontrolki(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Sciezka
+                  Kontrolki(f).OfType(Of Button).First(Function(b) b.Text = If(Sciezka Is Nothing, "Cancel", "Open")).PerformClick()
+              End Sub)
+    End Sub
+
+    Private Function Okno_Typu(Typ As String, Zadanie As Task) As Form
+        Dim Koniec As Date = Now.AddSeconds(60)
+        Do
+            Dim f As Form = Na_UI(Function() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.GetType.Name = Typ AndAlso x.Visible))
+            If f IsNot Nothing Then Return f
+            If Zadanie IsNot Nothing AndAlso Zadanie.IsCompleted Then Throw New InvalidOperationException("Nie pokazano okna " & Typ)
+            Threading.Thread.Sleep(100)
+        Loop While Now < Koniec
+        Throw New TimeoutException("Nie pokazano okna " & Typ)
+    End Function
+
+    ' Loads a JPK_KR file as the user does: the question, the file dialog, and the question about
+    ' currency sub-accounts when the file has accounts in several currencies.
+    Public Sub Wczytaj_Plik(Plik As String, Optional Odpowiedz_Waluty As String = "Nie dodawaj")
+        Dim Zadanie As Task = Bez_Czekania(Sub() Forma.Button_Wczytaj.PerformClick())
+        Odpowiedz_W_Oknie("JK_Komunikat", "Wczytaj", Zadanie)
+        Wybierz_Plik(IO.Path.Combine(Katalog_Danych, Plik), Zadanie)
+        Dim Koniec As Date = Now.AddSeconds(120)
+        While Not Zadanie.IsCompleted AndAlso Now < Koniec
+            If Na_UI(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Name = "JK_Komunikat" AndAlso x.Visible)) Then Odpowiedz_W_Oknie("JK_Komunikat", Odpowiedz_Waluty, Zadanie)
+            Threading.Thread.Sleep(100)
+        End While
+        Zadanie.Wait()
     End Sub
 
     Public Function Kontrolki(Rodzic As Control) As IEnumerable(Of Control)

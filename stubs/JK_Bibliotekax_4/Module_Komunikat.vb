@@ -166,7 +166,8 @@ Public Module Module_Form_Status
             Lista_Statusu.Columns.Add("Opis", 1200)
             Okno_Statusu.Controls.Add(Lista_Statusu)
         End If
-        If Nowa Then Lista_Statusu.Items.Clear()
+        ' a new operation starts after an empty line
+        If Nowa AndAlso Lista_Statusu.Items.Count > 0 Then Lista_Statusu.Items.Add("")
         Lista_Statusu.Visible = True
         Dim Znacznik As String = If(Tekst.Length >= 2 AndAlso Tekst(0) = "#"c, Tekst.Substring(0, 2).ToUpper, "")
         Dim Pozycja As New ListViewItem(If(Znacznik = "", Tekst, Tekst.Substring(2))) With {.Tag = Znacznik}

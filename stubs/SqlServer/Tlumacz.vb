@@ -314,6 +314,8 @@ Public Module Tlumacz
                     Do_ += 1
                 End While
                 Dim Agregat As New List(Of Token) From {New Token(Rodzaj.Slowo, "string_agg"), New Token(Rodzaj.Symbol, "(")}
+                ' SELECT DISTINCT drops repeated values before they are joined
+                If t(Od).Jest("DISTINCT") Then Agregat.Add(t(Od)) : Od += 1
                 Agregat.AddRange(t.GetRange(Od, Do_ - Od))
                 Agregat.Add(New Token(Rodzaj.Symbol, ",")) : Agregat.Add(New Token(Rodzaj.Tekst, ""))
                 Agregat.AddRange(Sortowanie)
