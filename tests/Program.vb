@@ -24,6 +24,8 @@ End Class
 Public Module Program
 
     Public Forma As Form1
+    ' the status the window showed when it had opened
+    Public Status_Po_Starcie As String
     Private Watek As Thread
     Public ReadOnly Katalog_Danych As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dane")
 
@@ -33,6 +35,8 @@ Public Module Program
         Using Druga As New SqlClient.SqlConnection("Data Source=" & JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj("Serwer").ToString & ";Initial Catalog=CDN_Firma2;user id=sa;password=jk")
             Druga.Open()
         End Using
+        ' the program opens on the company used last; the tests start on the demo company
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Firma", "cdn_demo")
         Watek = New Thread(Sub() JK_Import_JPK_KR.My.MyProject.Application.Run(New String() {}))
         Watek.SetApartmentState(ApartmentState.STA)
         Watek.IsBackground = True
@@ -47,6 +51,7 @@ Public Module Program
         While Na_UI(Function() Forma.TSL_Status.Text) <> "Dane wczytane." AndAlso Now < Koniec
             Thread.Sleep(200)
         End While
+        Status_Po_Starcie = Na_UI(Function() Forma.TSL_Status.Text)
     End Sub
 
     ' Closes the main window, which ends the program's UI thread.
@@ -78,9 +83,19 @@ Public Module Program
         Return Wynik.Task
     End Function
 
+    ' Clicks a button as the user does: its tab is brought to the front first (a hidden button takes no click).
+    Public Sub Nacisnij(Przycisk As Control)
+        Dim Rodzic As Control = Przycisk.Parent
+        While Rodzic IsNot Nothing AndAlso Not TypeOf Rodzic Is TabPage
+            Rodzic = Rodzic.Parent
+        End While
+        If Rodzic IsNot Nothing Then CType(Rodzic.Parent, TabControl).SelectedTab = CType(Rodzic, TabPage)
+        CType(Przycisk, Object).PerformClick()
+    End Sub
+
     ' Clicks a button and answers the message boxes it shows with the given button captions, in order.
     Public Sub Kliknij(Przycisk As Control, ParamArray Odpowiedzi As String())
-        Dim Zadanie As Task = Bez_Czekania(Sub() CType(Przycisk, Object).PerformClick())
+        Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Przycisk))
         For Each Odpowiedz In Odpowiedzi
             Odpowiedz_W_Oknie("JK_Komunikat", Odpowiedz, Zadanie)
         Next
@@ -105,7 +120,9 @@ Public Module Program
         Dim f As Form = Okno(Nazwa, Zadanie)
         Na_UI(Sub()
                   Komunikaty.Add(String.Join(" ", Kontrolki(f).OfType(Of Label).Select(Function(l) l.Text)))
-                  Kontrolki(f).OfType(Of Button).First(Function(b) b.Text = Przycisk).PerformClick()
+                  Dim b As Button = Kontrolki(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text = Przycisk)
+                  If b Is Nothing Then Throw New InvalidOperationException("Brak przycisku " & Przycisk & " w oknie: " & Komunikaty.Last)
+                  b.PerformClick()
               End Sub)
     End Sub
 
@@ -132,7 +149,7 @@ Public Module Program
     ' Loads a JPK_KR file as the user does: the question, the file dialog, and the question about
     ' currency sub-accounts when the file has accounts in several currencies.
     Public Sub Wczytaj_Plik(Plik As String, Optional Odpowiedz_Waluty As String = "Nie dodawaj")
-        Dim Zadanie As Task = Bez_Czekania(Sub() Forma.Button_Wczytaj.PerformClick())
+        Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_Wczytaj))
         Odpowiedz_W_Oknie("JK_Komunikat", "Wczytaj", Zadanie)
         Wybierz_Plik(IO.Path.Combine(Katalog_Danych, Plik), Zadanie)
         Dim Koniec As Date = Now.AddSeconds(120)
@@ -150,6 +167,27 @@ Public Module Program
     ' Lines of the status window of the last operation.
     Public Function Status() As List(Of String)
         Return Na_UI(Function() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "Form_Status").SelectMany(Function(f) Kontrolki(f).OfType(Of ListView).SelectMany(Function(l) l.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))).ToList)
+    End Function
+
+    ' Ticks the rows of a grid whose column holds one of the values, as the user does.
+    Public Sub Zaznacz(Siatka As DataGridView, Kolumna As String, ParamArray Wartosci As String())
+        Na_UI(Sub()
+                  For Each w As DataGridViewRow In Siatka.Rows
+                      If Wartosci.Contains(w.Cells(Kolumna).Value.ToString.Split({vbCrLf}, StringSplitOptions.None)(0)) Then w.Cells("Column_CheckBox").Value = True
+                  Next
+              End Sub)
+    End Sub
+
+    ' Selects the cell of the row whose column holds the value.
+    Public Sub Wybierz(Siatka As DataGridView, Kolumna As String, Wartosc As String)
+        Na_UI(Sub()
+                  Dim w As DataGridViewRow = Siatka.Rows.Cast(Of DataGridViewRow).First(Function(x) x.Cells(Kolumna).Value.ToString = Wartosc)
+                  Siatka.CurrentCell = w.Cells(Kolumna)
+              End Sub)
+    End Sub
+
+    Public Function Wiersze(Sql As String) As List(Of String)
+        Return Zapytanie(Sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) v.ToString))).ToList
     End Function
 
     ' A query on the company database, through the program's own connection.

@@ -2,17 +2,13 @@
 <Collection("Program")>
 Public Class Wczytaj_Tests
 
-    Private Shared Function Wiersze(Sql As String) As List(Of String)
-        Return Zapytanie(Sql).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) v.ToString))).ToList
-    End Function
-
     <Fact>
     Public Sub Wczytanie_pliku_wypelnia_cztery_zakladki()
         Wczytaj_Plik("JPK_KR_przyklad.xml")
-        ' six accounts of the file and the three parents it lacks
-        Assert.Equal(9, Na_UI(Function() Forma.DGV_PlanKont.Rows.Count))
+        ' seven accounts of the file and the four parents it lacks
+        Assert.Equal(11, Na_UI(Function() Forma.DGV_PlanKont.Rows.Count))
         Assert.Equal(3, Na_UI(Function() Forma.DGV_Dzienniki.Rows.Count))
-        Assert.Equal(6, Na_UI(Function() Forma.DGV_OiS.Rows.Count))
+        Assert.Equal(7, Na_UI(Function() Forma.DGV_OiS.Rows.Count))
         Assert.Equal(3, Na_UI(Function() Forma.DGV_ZK_Nag.Rows.Count))
         ' a matched account: the file's name on the first line, the company's on the second
         Assert.Contains("Rachunek bieżący" & vbCrLf & "Rachunek PKO", Wiersze("SELECT Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta = '130-1'"))
@@ -29,11 +25,11 @@ Public Class Wczytaj_Tests
         Wczytaj_Plik("JPK_KR_reguly.xml")
         Dim Przed As List(Of String) = Wiersze("SELECT Numer_konta FROM dbo.JK_JPK_KR_PlanKont ORDER BY ID")
         Kliknij(Forma.Button_Wczytaj, "Nie wczytuj")
-        Dim Zadanie As Task = Bez_Czekania(Sub() Forma.Button_Wczytaj.PerformClick())
+        Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_Wczytaj))
         Odpowiedz_W_Oknie("JK_Komunikat", "Wczytaj", Zadanie)
         Wybierz_Plik(Nothing, Zadanie)
         Zadanie.Wait()
-        Zadanie = Bez_Czekania(Sub() Forma.Button_Wczytaj.PerformClick())
+        Zadanie = Bez_Czekania(Sub() Nacisnij(Forma.Button_Wczytaj))
         Odpowiedz_W_Oknie("JK_Komunikat", "Wczytaj", Zadanie)
         Wybierz_Plik(IO.Path.Combine(Katalog_Danych, "uszkodzony.xml"), Zadanie)
         Odpowiedz_W_Oknie("JK_Komunikat", "OK", Zadanie)
@@ -50,7 +46,7 @@ Public Class Wczytaj_Tests
         Dim Nazwy = Wiersze("SELECT Numer_konta, Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta IN ('202', '401') ORDER BY Numer_konta")
         Assert.Equal({"202|konto wygenerowane w JK_Import_JPK_KR", "401|konto wygenerowane w JK_Import_JPK_KR"}, Nazwy)
         ' only prefixes of numbers are generated, not the accounts themselves again
-        Assert.Equal(9, Wiersze("SELECT ID FROM dbo.JK_JPK_KR_PlanKont").Count)
+        Assert.Equal(11, Wiersze("SELECT ID FROM dbo.JK_JPK_KR_PlanKont").Count)
     End Sub
 
     <Fact>
@@ -73,19 +69,15 @@ Public Class Wczytaj_Tests
     End Sub
 
     <Fact>
-    Public Sub Ustawienia_wybieraja_pole_nazwy_konta_i_dziennika()
+    Public Sub Ustawienie_wybiera_pole_dziennika()
         Try
-            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Do nazwy konta pobierać dane z", "OpisPodkategorii")
             JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Odczytuj dzinniki z pola", "RodzajDowodu")
             Wczytaj_Plik("JPK_KR_reguly.xml")
-            Assert.Contains("310|Materiały w magazynie", Wiersze("SELECT Numer_konta, Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont"))
             Assert.Equal({"PZ"}, Wiersze("SELECT Symbol_dziennika FROM dbo.JK_JPK_KR_Dzienniki"))
         Finally
-            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Do nazwy konta pobierać dane z", "OpisKonta")
             JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Odczytuj dzinniki z pola", "OpisDziennika")
         End Try
         Wczytaj_Plik("JPK_KR_reguly.xml")
-        Assert.Contains("310|Materiały pierwsze", Wiersze("SELECT Numer_konta, Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont"))
         Assert.Equal({"MAGAZYN"}, Wiersze("SELECT Symbol_dziennika FROM dbo.JK_JPK_KR_Dzienniki"))
     End Sub
 

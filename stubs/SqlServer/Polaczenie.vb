@@ -193,6 +193,7 @@ Public Class Polaczenie
                 End Using
             End Using
         End If
+        Dorzuc_Porzadek_Klucza(t)
         Dim Sql As String = Przetlumacz(t)
         Using Polecenie As New NpgsqlCommand(Sql, Pg, Tx)
             If Parametry IsNot Nothing Then
@@ -211,6 +212,23 @@ Public Class Polaczenie
             End Using
         End Using
         If t(0).Jest("CREATE") AndAlso t.Count > 1 AndAlso t(1).Jest("TABLE") Then Serwer.Zapisz_Pisownie(Pg, Baza, t)
+    End Sub
+
+    ' SQL Server reads a table with a clustered primary key in key order, and the program relies on
+    ' it (rows of a grid keep their places after an update); a SELECT from one such table without
+    ' ORDER BY gets ORDER BY its key.
+    Private Sub Dorzuc_Porzadek_Klucza(t As List(Of Token))
+        Dim Zewn As List(Of Token) = Na_Glebokosci_0(t)
+        If Not t(0).Jest("SELECT") OrElse Zewn.Any(Function(x) x.Jest("ORDER", "GROUP", "UNION", "DISTINCT", "TOP", "JOIN", "INTO")) OrElse t.Any(Function(x) x.Jest("COUNT", "SUM", "MAX", "MIN", "AVG")) Then Return
+        Dim z As Integer = Zewn.FindIndex(Function(x) x.Jest("FROM"))
+        If z < 0 Then Return
+        Dim Tabela As List(Of Token) = Zewn.Skip(z + 1).TakeWhile(Function(x) Not x.Jest("WHERE")).ToList
+        If Tabela.Any(Function(x) x.Jest(",", "(")) OrElse Tabela.Count = 0 OrElse Tabela.Count > 4 Then Return
+        Using Polecenie As New NpgsqlCommand("SELECT a.attname::text FROM pg_index i JOIN pg_attribute a ON a.attrelid = i.indrelid AND a.attnum = i.indkey[0] WHERE i.indisprimary AND i.indrelid = to_regclass(@t)", Pg, Tx)
+            Polecenie.Parameters.AddWithValue("t", Przetlumacz(Tabela.Take(If(Tabela.Count >= 3 AndAlso Tabela(1).Jest("."), 3, 1)).ToList).Replace(" ", "").ToLowerInvariant)
+            Dim Klucz As Object = Polecenie.ExecuteScalar()
+            If Klucz IsNot Nothing Then t.AddRange({New Token(Rodzaj.Slowo, "ORDER"), New Token(Rodzaj.Slowo, "BY"), New Token(Rodzaj.Slowo, CStr(Klucz))})
+        End Using
     End Sub
 
     ' Sends a result set: metadata with the query's spelling of names, then the rows.
