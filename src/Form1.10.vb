@@ -14,7 +14,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Dodaj_PK(ByVal _Co_Generowac As String)
 
-        Dim Konto_Techniczne_Groszowki As String = JK_Rejestry.Rejestr_Odczytaj("Konto dla zapisu technicznego", False).ToString.Trim
+        Dim Konto_Techniczne_Groszowki As String = JK_Rejestry.Rejestr_Odczytaj("Konto dla zapisu technicznego", False).ToString.Trim.ToUpper
         Dim Kwota_WN_Dodawana As Double = 0
         Dim Kwota_MA_Dodawana As Double = 0
 

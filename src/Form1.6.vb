@@ -591,9 +591,9 @@ Partial Public Class Form1
                             Case "Koszty"
                                 Konto_OPT.TypKonta = 5
                             Case "Przychody-koszty"
-                                Konto_OPT.TypKonta = 6
-                            Case "Pozabilansowe"
                                 Konto_OPT.TypKonta = 7
+                            Case "Pozabilansowe"
+                                Konto_OPT.TypKonta = 6
                         End Select
 
                         ' PLN is stored as an empty symbol. Any other code is trimmed and

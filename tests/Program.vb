@@ -85,12 +85,17 @@ Public Module Program
 
     ' Clicks a button as the user does: its tab is brought to the front first (a hidden button takes no click).
     Public Sub Nacisnij(Przycisk As Control)
-        Dim Rodzic As Control = Przycisk.Parent
+        Pokaz_Zakladke(Przycisk)
+        CType(Przycisk, Object).PerformClick()
+    End Sub
+
+    ' Brings the tab that holds the control to the front.
+    Public Sub Pokaz_Zakladke(Kontrolka As Control)
+        Dim Rodzic As Control = Kontrolka.Parent
         While Rodzic IsNot Nothing AndAlso Not TypeOf Rodzic Is TabPage
             Rodzic = Rodzic.Parent
         End While
         If Rodzic IsNot Nothing Then CType(Rodzic.Parent, TabControl).SelectedTab = CType(Rodzic, TabPage)
-        CType(Przycisk, Object).PerformClick()
     End Sub
 
     ' Clicks a button and answers the message boxes it shows with the given button captions, in order.
@@ -172,6 +177,7 @@ Public Module Program
     ' Ticks the rows of a grid whose column holds one of the values, as the user does.
     Public Sub Zaznacz(Siatka As DataGridView, Kolumna As String, ParamArray Wartosci As String())
         Na_UI(Sub()
+                  Pokaz_Zakladke(Siatka)
                   For Each w As DataGridViewRow In Siatka.Rows
                       If Wartosci.Contains(w.Cells(Kolumna).Value.ToString.Split({vbCrLf}, StringSplitOptions.None)(0)) Then w.Cells("Column_CheckBox").Value = True
                   Next
@@ -181,6 +187,7 @@ Public Module Program
     ' Selects the cell of the row whose column holds the value.
     Public Sub Wybierz(Siatka As DataGridView, Kolumna As String, Wartosc As String)
         Na_UI(Sub()
+                  Pokaz_Zakladke(Siatka)
                   Dim w As DataGridViewRow = Siatka.Rows.Cast(Of DataGridViewRow).First(Function(x) x.Cells(Kolumna).Value.ToString = Wartosc)
                   Siatka.CurrentCell = w.Cells(Kolumna)
               End Sub)

@@ -125,10 +125,14 @@ Namespace CDNBase
             End Get
         End Property
 
+        Private Function Wlasciwosc(Nazwa As String) As PropertyInfo
+            Return Me.GetType.GetProperty(Nazwa, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
+        End Function
+
         Friend Sub Wczytaj(Wiersz As DataRow)
             ID = CInt(Wiersz(Klucz))
             For Each Para In Kolumny
-                Dim p As PropertyInfo = Me.GetType.GetProperty(Para.Split("="c)(0))
+                Dim p As PropertyInfo = Wlasciwosc(Para.Split("="c)(0))
                 Dim Wartosc As Object = Wiersz(Para.Split("="c)(1))
                 If Not IsDBNull(Wartosc) Then p.SetValue(Me, Convert.ChangeType(Wartosc, p.PropertyType))
             Next
@@ -136,7 +140,7 @@ Namespace CDNBase
 
         Friend Overridable Function Braki() As String
             Dim Puste = Wymagane.Where(Function(n)
-                                           Dim v As Object = Me.GetType.GetProperty(n).GetValue(Me)
+                                           Dim v As Object = Wlasciwosc(n).GetValue(Me)
                                            Return v Is Nothing OrElse v.ToString.Trim = "" OrElse v.ToString = "0"
                                        End Function).ToList
             Return If(Puste.Count = 0, "", Me.GetType.Name & ": " & String.Join(", ", Puste))
@@ -146,7 +150,7 @@ Namespace CDNBase
         Protected Overridable Function Wartosci() As Dictionary(Of String, Object)
             Dim Wynik As New Dictionary(Of String, Object)
             For Each Para In Kolumny
-                Wynik(Para.Split("="c)(1)) = If(Me.GetType.GetProperty(Para.Split("="c)(0)).GetValue(Me), DBNull.Value)
+                Wynik(Para.Split("="c)(1)) = If(Wlasciwosc(Para.Split("="c)(0)).GetValue(Me), DBNull.Value)
             Next
             Return Wynik
         End Function
