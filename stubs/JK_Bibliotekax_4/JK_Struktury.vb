@@ -141,6 +141,27 @@ Public Module JK_Struktury
                 Dim Nazwa As String = Tabela.Substring(0, Tabela.IndexOf(" "c))
                 Module_JK_Tabele.Tabela_WykonajPolecenie("IF OBJECT_ID('dbo." & Nazwa & "') IS NULL CREATE TABLE dbo." & Tabela)
             Next
+            ' Proposals of entities of CDN.PodmiotyView (@typ: 1 contractors, 3 employees) for the
+            ' dictionary accounts of that type: all of them with their best match (@tryb 1), or every
+            ' candidate of the account @konto (@tryb 0). The weight adds up what matches: the account's
+            ' last segment as the entity's code (100), as its NIP or PESEL (80), and the account's name
+            ' as the entity's name (50).
+            If IsDBNull(If(Module_JK_Tabele.Tabela_WykonajPolecenie_Scalar("SELECT OBJECT_ID('dbo.JK_PobierzPropozycjeKontrahenta')"), DBNull.Value)) Then
+                Module_JK_Tabele.Tabela_WykonajPolecenie("CREATE FUNCTION dbo.JK_PobierzPropozycjeKontrahenta(@konto NVARCHAR(255), @typ INT, @tryb INT) RETURNS TABLE AS RETURN (
+                    SELECT Numer_konta, Pod_Kod, Pod_PodId, TotalWaga, Nazwa, NIP_Pesel FROM (
+                        SELECT w.*, ROW_NUMBER() OVER (PARTITION BY w.Numer_konta ORDER BY w.TotalWaga DESC, w.Pod_PodId) AS Miejsce FROM (
+                            SELECT k.Numer_konta, p.Pod_Kod, p.Pod_PodId, p.Pod_Nazwa1 AS Nazwa, CASE WHEN @typ = 3 THEN p.Pod_Pesel ELSE p.Pod_NIP END AS NIP_Pesel,
+                                CASE WHEN k.Segment = p.Pod_Kod THEN 100 ELSE 0 END
+                                + CASE WHEN k.Segment = REPLACE(p.Pod_NIP, '-', '') OR k.Segment = p.Pod_Pesel THEN 80 ELSE 0 END
+                                + CASE WHEN k.Nazwa = p.Pod_Nazwa1 THEN 50 ELSE 0 END AS TotalWaga
+                            FROM (SELECT Numer_konta, RIGHT(Numer_konta, CHARINDEX('-', REVERSE(Numer_konta) + '-') - 1) AS Segment,
+                                    CASE WHEN CHARINDEX(CHAR(13), Nazwa_konta) > 0 THEN LEFT(Nazwa_konta, CHARINDEX(CHAR(13), Nazwa_konta) - 1) ELSE Nazwa_konta END AS Nazwa
+                                  FROM dbo.JK_JPK_KR_PlanKont
+                                  WHERE Slownik LIKE CASE WHEN @typ = 3 THEN 'Pracownicy%' ELSE 'Kontrahenci%' END AND (@tryb = 1 OR Numer_konta = @konto)) k
+                            INNER JOIN CDN.PodmiotyView p ON p.Pod_PodmiotTyp = @typ AND p.Pod_Nieaktywny = 0
+                        ) w WHERE w.TotalWaga > 0
+                    ) m WHERE @tryb = 0 OR m.Miejsce = 1)")
+            End If
         End Sub
 
     End Class

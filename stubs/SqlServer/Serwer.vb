@@ -75,6 +75,7 @@ Public Module Serwer
                 "CREATE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres';" &
                 "CREATE FUNCTION public.jk_len(text) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT length(rtrim($1)) $$;" &
                 "CREATE FUNCTION public.jk_charindex(text, text, int DEFAULT 1) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN $1 IS NULL OR $2 IS NULL THEN NULL WHEN strpos(lower(substr($2, greatest($3, 1))), lower($1)) = 0 THEN 0 ELSE strpos(lower(substr($2, greatest($3, 1))), lower($1)) + greatest($3, 1) - 1 END $$;" &
+                "CREATE FUNCTION public.jk_left(text, int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT rtrim(left($1, $2)) $$;" &
                 "CREATE FUNCTION public.jk_stuff(text, int, int, text) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT overlay($1 placing $4 from $2 for $3) $$;" &
                 "CREATE FUNCTION public.jk_object_id(text) RETURNS oid LANGUAGE sql STABLE AS $$ SELECT COALESCE(to_regclass(lower($1))::oid, (SELECT p.oid FROM pg_proc p JOIN pg_namespace n ON n.oid = p.pronamespace WHERE n.nspname || '.' || p.proname = lower(CASE WHEN position('.' in $1) > 0 THEN $1 ELSE 'dbo.' || $1 END) LIMIT 1)) $$;" &
                 "CREATE OPERATOR public.+ (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);", Pg).ExecuteNonQuery()

@@ -211,6 +211,11 @@ Public Module Tlumacz
                     x.T = "jk_len"
                 ElseIf x.Jest("CHARINDEX") AndAlso Wywolanie Then
                     x.T = "jk_charindex"
+                ElseIf x.Jest("OBJECT_ID") AndAlso Wywolanie Then
+                    x.T = "jk_object_id"
+                ElseIf x.Jest("LEFT") AndAlso Wywolanie Then
+                    ' comparisons ignore trailing spaces in SQL Server; its result is compared so
+                    x.T = "jk_left"
                 ElseIf x.Jest("SCOPE_IDENTITY") AndAlso Wywolanie Then
                     x.T = "lastval"
                 ElseIf x.Jest("GETDATE") AndAlso Wywolanie Then

@@ -1,0 +1,55 @@
+Imports JK_Import_JPK_KR
+' Screen Form5 (dictionary mapping), opened over the running Form1 as the program would.
+<Collection("Program")>
+Public Class Form5_Tests
+    Implements IDisposable
+
+    Private ReadOnly f As Form5
+
+    Public Sub New()
+        Wczytaj_Plik("JPK_KR_przyklad.xml")
+        Zapytanie("DELETE FROM dbo.JK_JPK_KR_Slownik_Mapowania")
+        Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Slownik = 'Kontrahenci - pozycja słownika' WHERE Numer_konta = '202-BETA'")
+        Zapytanie("DELETE FROM CDN.Kontrahenci WHERE Knt_Kod <> 'ALFA'")
+        Zapytanie("INSERT INTO CDN.Kontrahenci (Knt_Kod, Knt_Nazwa1, Knt_Nipe) VALUES ('BETA', 'Beta Serwis s.c.', '1234567890')")
+        f = Na_UI(Function()
+                      Dim Okno As New Form5
+                      Okno.Show(Forma)
+                      Return Okno
+                  End Function)
+        Dim Koniec As Date = Now.AddSeconds(60)
+        While Na_UI(Function() f.DGV_Slownik_Plik.Rows.Count) = 0 AndAlso Now < Koniec
+            Threading.Thread.Sleep(100)
+        End While
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Na_UI(Sub() If Not f.IsDisposed Then f.Close())
+        Zapytanie("DELETE FROM CDN.Kontrahenci WHERE Knt_Kod <> 'ALFA'")
+    End Sub
+
+    Private Function Mapowania() As List(Of String)
+        Return Wiersze("SELECT Mapowania_Konto, Mapowania_Wartosc, Mapowania_Typ FROM dbo.JK_JPK_KR_Slownik_Mapowania ORDER BY Mapowania_ID")
+    End Function
+
+    <Fact>
+    Public Sub Automatyczne_i_reczne_mapowanie_oraz_podmiana_numerow_kont()
+        ' automatic: the code and the name match
+        Kliknij(f.Button_AutoMapowanie, "Zastąp automatyczne i szukaj nowych")
+        Assert.Equal({"202-BETA|BETA|150"}, Mapowania())
+        ' manual: another entity replaces the automatic one
+        Wybierz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA")
+        Wybierz(f.DGV_Slownik_Optima, "Pod_Kod", "ALFA")
+        Kliknij(f.Button_Mapuj, "Zamień mapowanie")
+        Assert.Equal({"202-BETA|ALFA|-1"}, Mapowania())
+        ' a manual mapping stays when the automatic ones are replaced
+        Kliknij(f.Button_AutoMapowanie, "Zastąp automatyczne i szukaj nowych")
+        Assert.Equal({"202-BETA|ALFA|-1"}, Mapowania())
+        ' saving replaces the account number in the chart, the balances and the lines
+        Kliknij(f.Button_Zapisz, "Nie, nie kasuj", "OK")
+        Assert.Equal({"202-ALFA"}, Wiersze("SELECT Numer_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '202-%'"))
+        Assert.Equal({"202-ALFA"}, Wiersze("SELECT Numer_konta FROM dbo.JK_JPK_KR_OiS WHERE Numer_konta LIKE '202-%'"))
+        Assert.Equal({"202-ALFA"}, Wiersze("SELECT KodKontaMa FROM dbo.JK_JPK_KR_ZK WHERE KodKontaMa LIKE '202-%'"))
+    End Sub
+
+End Class
