@@ -109,6 +109,28 @@ Public Class Eksport_Tests
     End Sub
 
     <Fact>
+    Public Sub PK_z_obrotow_bilansowane_kontem_technicznym_wskazanym_przez_uzytkownika()
+        Zapytanie("INSERT INTO CDN.Konta (Acc_OObId, Acc_Numer, Acc_NumerIdx, Acc_Segment, Acc_Nazwa, Acc_TypKonta) VALUES (1, '490', '490', '490', 'Rozliczenie', 7)")
+        Zaznacz(Forma.DGV_OiS, "Numer_konta", "100")
+        Na_UI(Sub()
+                  Forma._Czy_Wersja_Demo = False
+                  Forma.CheckBox_OiS_Generowanie_BO.Checked = False
+                  Forma.CheckBox_OiS_Generowanie_Dok.Checked = True
+                  Forma.RadioButton_OiS_Gen_Obroty.Checked = True
+                  Forma.ComboBox_OiS_Dziennik.Text = "KASA"
+              End Sub)
+        ' with the default setting "Zawsze pytaj" the user picks the technical account
+        Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_OiS_Wykonaj))
+        Dim Lista As JK_Bibliotekax_4.JK_Form_Wprowadz_Lista = Okno_Typu("JK_Form_Wprowadz_Lista", Zadanie)
+        Na_UI(Sub()
+                  Lista.ComboBox1.SelectedValue = "490"
+                  Lista.Przycisk_OK.PerformClick()
+              End Sub)
+        Zadanie.Wait()
+        Assert.Equal({"KASA/1/2025|100|Wn|200.00", "KASA/1/2025|490|Ma|200.00"}, Wiersze("SELECT n.DeN_NumerPelny, k.Acc_Numer, d.DeK_Strona, d.DeK_Kwota FROM CDN.DekretyNag n INNER JOIN CDN.DekretyElem e ON e.DeE_DeNId = n.DeN_DeNId INNER JOIN CDN.DekretyKonta d ON d.DeK_DeEId = e.DeE_DeEId INNER JOIN CDN.Konta k ON k.Acc_AccId = d.DeK_AccId WHERE n.DeN_OObId = 1 ORDER BY k.Acc_Numer"))
+    End Sub
+
+    <Fact>
     Public Sub Eksport_zapisow_jako_dekret_z_pozycjami()
         Zapytanie("INSERT INTO CDN.Konta (Acc_OObId, Acc_Numer, Acc_NumerIdx, Acc_Segment, Acc_Nazwa, Acc_TypKonta) VALUES (1, '130-1', '130.1', '1', 'Rachunek', 1)")
         Zaznacz(Forma.DGV_ZK_Nag, "NrZapisuDziennika", "KASA/1/2026")

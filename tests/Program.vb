@@ -140,7 +140,7 @@ Public Module Program
               End Sub)
     End Sub
 
-    Private Function Okno_Typu(Typ As String, Zadanie As Task) As Form
+    Public Function Okno_Typu(Typ As String, Zadanie As Task) As Form
         Dim Koniec As Date = Now.AddSeconds(60)
         Do
             Dim f As Form = Na_UI(Function() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.GetType.Name = Typ AndAlso x.Visible))

@@ -150,7 +150,9 @@ Namespace CDNBase
         Protected Overridable Function Wartosci() As Dictionary(Of String, Object)
             Dim Wynik As New Dictionary(Of String, Object)
             For Each Para In Kolumny
-                Wynik(Para.Split("="c)(1)) = If(Wlasciwosc(Para.Split("="c)(0)).GetValue(Me), DBNull.Value)
+                Dim Wartosc As Object = Wlasciwosc(Para.Split("="c)(0)).GetValue(Me)
+                ' a date never set is no date
+                Wynik(Para.Split("="c)(1)) = If(Wartosc Is Nothing OrElse (TypeOf Wartosc Is Date AndAlso CDate(Wartosc) = Date.MinValue), DBNull.Value, Wartosc)
             Next
             Return Wynik
         End Function
