@@ -92,6 +92,8 @@ Public Class JKDGV_Class
         Me.DGV = DGV : Me.Kolumny = Kolumny : Me.Tabela = Tabela : Me.Sortowanie = Sortowanie
         Me.Edycja = Edycja : Me.Szukaj = Szukaj : Me.AutoSzukanie = AutoSzukanie
         DataSource_Where = Warunek
+        ' Mono draws no text in a row lower than its font needs (the designers ask for 16)
+        DGV.RowTemplate.Height = Math.Max(DGV.RowTemplate.Height, DGV.Font.Height + 9)
         DGV.AutoGenerateColumns = True
         DGV.AllowUserToAddRows = False
         DGV.ReadOnly = False
