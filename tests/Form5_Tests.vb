@@ -52,4 +52,25 @@ Public Class Form5_Tests
         Assert.Equal({"202-ALFA"}, Wiersze("SELECT KodKontaMa FROM dbo.JK_JPK_KR_ZK WHERE KodKontaMa LIKE '202-%'"))
     End Sub
 
+    <Fact>
+    Public Sub Mapowanie_po_ID_podmiotu_zapisane_w_planie_i_usuwanie_mapowan()
+        Na_UI(Sub() f.RB_UstawPodmiot.Checked = True)
+        Wybierz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA")
+        Wybierz(f.DGV_Slownik_Optima, "Pod_Kod", "BETA")
+        Kliknij(f.Button_Mapuj)
+        Dim Id As String = Wiersze("SELECT Knt_KntID FROM CDN.Kontrahenci WHERE Knt_Kod = 'BETA'").Single
+        Assert.Equal({"202-BETA|ID: " & Id & "|-1"}, Mapowania())
+        ' deleting the selected mapping, then a ticked one
+        Kliknij(f.Button_UsunMapowanie)
+        Assert.Empty(Mapowania())
+        Kliknij(f.Button_Mapuj)
+        Zaznacz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA")
+        Kliknij(f.Button_UsunMapowanieZaznaczone)
+        Assert.Empty(Mapowania())
+        ' saved, the mapping by ID goes into the chart; the account keeps its number
+        Kliknij(f.Button_Mapuj)
+        Kliknij(f.Button_Zapisz, "Tak, skasuj", "OK")
+        Assert.Equal({"202-BETA|ID: " & Id}, Wiersze("SELECT Numer_konta, Mapowanie FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '202-%'"))
+    End Sub
+
 End Class
