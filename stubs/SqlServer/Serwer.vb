@@ -11,6 +11,8 @@ Public Module Serwer
 
     Private Ustawienia As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly Blokada As New Object
+    ' sys.databases lists the user databases (PostgreSQL's own "postgres" stands for master)
+    Private Const Widok_Baz As String = "CREATE OR REPLACE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres'"
     Private ReadOnly Pisownie As New ConcurrentDictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
 
     Public Sub Main(Argumenty As String())
@@ -18,6 +20,10 @@ Public Module Serwer
         For Each Linia In File.ReadAllLines(Plik).Where(Function(l) l.Contains("=") AndAlso Not l.TrimStart.StartsWith("#"))
             Ustawienia(Linia.Substring(0, Linia.IndexOf("="c)).Trim) = Linia.Substring(Linia.IndexOf("="c) + 1).Trim
         Next
+        Using Glowna As New NpgsqlConnection(Polaczenie_Pg("postgres"))
+            Glowna.Open()
+            Call New NpgsqlCommand("CREATE TABLE IF NOT EXISTS public.jk_pisownia (nazwa text PRIMARY KEY, pisownia text); CREATE SCHEMA IF NOT EXISTS sys; " & Widok_Baz, Glowna).ExecuteNonQuery()
+        End Using
         Otworz(Ustawienia("Demo")).Dispose()
         Dim Sluchacz As New TcpListener(IPAddress.Parse(Ustawienia("Adres")), CInt(Ustawienia("Port")))
         Sluchacz.Start()
@@ -46,7 +52,6 @@ Public Module Serwer
                     Dim Jest As Object = Zapytanie.ExecuteScalar()
                     If Jest Is Nothing Then Utworz_Baze(Glowna, Baza)
                 End If
-                Call New NpgsqlCommand("CREATE TABLE IF NOT EXISTS public.jk_pisownia (nazwa text PRIMARY KEY, pisownia text); CREATE SCHEMA IF NOT EXISTS sys; CREATE OR REPLACE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres'", Glowna).ExecuteNonQuery()
             End Using
         End SyncLock
         Dim Polaczenie As New NpgsqlConnection(Polaczenie_Pg(Baza))
@@ -72,7 +77,7 @@ Public Module Serwer
             Call New NpgsqlCommand(
                 "CREATE EXTENSION IF NOT EXISTS citext; CREATE SCHEMA dbo; CREATE SCHEMA cdn; CREATE SCHEMA sys;" &
                 "CREATE TABLE public.jk_pisownia (nazwa citext PRIMARY KEY, pisownia text);" &
-                "CREATE VIEW sys.databases AS SELECT datname::text AS name, (row_number() OVER (ORDER BY datname) + 4)::int AS database_id FROM pg_database WHERE NOT datistemplate AND datname <> 'postgres';" &
+                Widok_Baz & ";" &
                 "CREATE FUNCTION public.jk_len(text) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT length(rtrim($1)) $$;" &
                 "CREATE FUNCTION public.jk_charindex(text, text, int DEFAULT 1) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN $1 IS NULL OR $2 IS NULL THEN NULL WHEN strpos(lower(substr($2, greatest($3, 1))), lower($1)) = 0 THEN 0 ELSE strpos(lower(substr($2, greatest($3, 1))), lower($1)) + greatest($3, 1) - 1 END $$;" &
                 "CREATE FUNCTION public.jk_left(text, int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT rtrim(left($1, $2)) $$;" &
