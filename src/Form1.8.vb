@@ -130,7 +130,9 @@ Partial Public Class Form1
                     Else
                         Symbol = Mid(JK_Split(WZ("Symbol_dziennika").ToString, vbCrLf, StringSplitOptions.None)(0).ToString.Trim.ToUpper, 1, 20)
                     End If
-                    Dim Nazwa As String = Mid(JK_Split(WZ("Nazwa_dziennika").ToString, vbCrLf, StringSplitOptions.None)(0).ToString.Trim.ToUpper, 1, 50)
+                    ' A renamed name (part 1) wins over the imported one, as with the symbol.
+                    Dim ParsNazwa() As String = JK_Split(WZ("Nazwa_dziennika").ToString, vbCrLf, StringSplitOptions.None)
+                    Dim Nazwa As String = Mid(ParsNazwa(If(ParsNazwa.Length > 1, 1, 0)).ToString.Trim.ToUpper, 1, 50)
 
                     Dim TmpDziennik As CDNDave.Dziennik
 

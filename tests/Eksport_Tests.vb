@@ -87,11 +87,19 @@ Public Class Eksport_Tests
     End Sub
 
     <Fact>
-    Public Sub Eksport_dziennikow_zaklada_brakujace()
-        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "ZAKUPY MATERIAŁÓW", "BANK")
+    Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
+        ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
+        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "ZAKUPY MATERIAŁÓW")
+        Na_UI(Sub()
+                  Forma.TextBox_Dzienniki_SymbolDziennika.Text = "ZAK"
+                  Forma.TextBox_Dzienniki_NazwaDziennika.Text = "Zakupy biurowe"
+              End Sub)
+        Kliknij(Forma.Button_Dzienniki_Symbol, "Nie")
+        Kliknij(Forma.Button_Dzienniki_Nazwa, "Nie")
+        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_Dziennik_Wykonaj, "Tak")
-        Assert.Equal({"BANK|Dziennik bankowy", "KASA|Dziennik kasowy", "ZAKUPY MATERIAŁÓW|ZAKUPY MATERIAŁÓW"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
+        Assert.Equal({"BANK|Dziennik bankowy", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
     End Sub
 
     <Fact>
