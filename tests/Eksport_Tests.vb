@@ -75,7 +75,13 @@ Public Class Eksport_Tests
 
     <Fact>
     Public Sub Eksport_planu_kont_z_rodzicami_typami_i_kontrahentem()
-        Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Slownik = 'Kontrahenci - pozycja słownika', Rozrachunkowe = 'Tak' WHERE Numer_konta = '202-BETA'")
+        Ustaw_Slownik("Kontrahenci", "202")
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202")
+        Na_UI(Sub()
+                  Forma.CheckBox_Rozrachunkowe.Checked = True
+                  Forma.CheckBox_Rozrachunkowe_Analityki.Checked = True
+              End Sub)
+        Kliknij(Forma.Button_Rozrachunkowe, "Tak")
         Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Typ_konta = 'Pozabilansowe' WHERE Numer_konta = '401-01'")
         Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401", "401-01")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)

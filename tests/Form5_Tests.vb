@@ -9,7 +9,7 @@ Public Class Form5_Tests
     Public Sub New()
         Wczytaj_Plik("JPK_KR_przyklad.xml")
         Zapytanie("DELETE FROM dbo.JK_JPK_KR_Slownik_Mapowania")
-        Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Slownik = 'Kontrahenci - pozycja słownika' WHERE Numer_konta = '202-BETA'")
+        Ustaw_Slownik("Kontrahenci", "202")
         Zapytanie("DELETE FROM CDN.Kontrahenci WHERE Knt_Kod <> 'ALFA'")
         Zapytanie("INSERT INTO CDN.Kontrahenci (Knt_Kod, Knt_Nazwa1, Knt_Nipe) VALUES ('BETA', 'Beta Serwis s.c.', '1234567890')")
         f = Na_UI(Function()

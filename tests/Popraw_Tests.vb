@@ -29,29 +29,31 @@ Public Class Popraw_Tests
 
     <Fact>
     Public Sub Slownik_zaznaczonych_i_ich_subkont_zmienia_pierwsza_linie()
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "234", "130-1")
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "234", "202")
         Na_UI(Sub() Forma.ComboBox_Slownik.Text = "Banki")
         Kliknij(Forma.Button_Slownik, "Nie")
-        ' the first line is replaced and the company's value after CR LF kept; a cell with no
-        ' value stays without one (text + NULL is NULL)
+        ' the first line is replaced and the company's value after CR LF kept; accounts loaded
+        ' without a dictionary (not in Optima) get it too
         Assert.Equal("Banki - pozycja słownika" & vbCrLf & "Pracownicy", Konto("Slownik", "234-KOWALSKI"))
-        Assert.Equal("", Konto("Slownik", "130-1"))
+        Assert.Equal("Banki" & vbCrLf, Konto("Slownik", "202"))
+        Assert.Equal("Banki - pozycja słownika" & vbCrLf, Konto("Slownik", "202-BETA"))
         ' "Nie" keeps the ticks
         Assert.Equal(2, Na_UI(Function() JK_JPK_KR_Module.JKDGV_PlanKont.Oddaj_Zaznaczone_Wiersze().Count))
     End Sub
 
     <Fact>
     Public Sub Rozrachunkowe_ustawione_i_zdjete_z_analitykami()
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "130")
+        ' 202-BETA is not in Optima: loaded without a value
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202")
         Na_UI(Sub()
                   Forma.CheckBox_Rozrachunkowe.Checked = True
                   Forma.CheckBox_Rozrachunkowe_Analityki.Checked = True
               End Sub)
         Kliknij(Forma.Button_Rozrachunkowe, "Nie")
-        Assert.Equal("Tak" & vbCrLf, Konto("Rozrachunkowe", "130-1"))
+        Assert.Equal("Tak" & vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
         Na_UI(Sub() Forma.CheckBox_Rozrachunkowe.Checked = False)
         Kliknij(Forma.Button_Rozrachunkowe, "Tak")
-        Assert.Equal(vbCrLf, Konto("Rozrachunkowe", "130-1"))
+        Assert.Equal(vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
     End Sub
 
     <Fact>

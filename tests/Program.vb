@@ -165,6 +165,14 @@ Public Module Program
         Zadanie.Wait()
     End Sub
 
+    ' Sets the dictionary of the accounts and, in its item form, of their sub-accounts with the
+    ' button, as the user does; the ticks are cleared after.
+    Public Sub Ustaw_Slownik(Slownik As String, ParamArray Konta As String())
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", Konta)
+        Na_UI(Sub() Forma.ComboBox_Slownik.Text = Slownik)
+        Kliknij(Forma.Button_Slownik, "Tak")
+    End Sub
+
     Public Function Kontrolki(Rodzic As Control) As IEnumerable(Of Control)
         Return Rodzic.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Kontrolki(c)))
     End Function

@@ -16,6 +16,7 @@ Public Class Polaczenie
     Private Deskryptor As Long = 0
     Private FmtOnly As Boolean = False
     Private Bulk_Tabela As String = Nothing
+    Private Bulk_Keep_Nulls As Boolean = False
     Private Shared Licznik_Transakcji As Long = 0
 
     Public Sub New(Strumien As Stream)
@@ -157,6 +158,7 @@ Public Class Polaczenie
         End If
         If t.Count > 1 AndAlso t(0).Jest("INSERT") AndAlso t(1).Jest("BULK") Then
             Bulk_Tabela = Tlumacz.Tekst(t.Skip(2).TakeWhile(Function(x) Not x.Jest("(")))
+            Bulk_Keep_Nulls = t.Any(Function(x) x.Jest("KEEP_NULLS"))
             o.Done(Token_Done, Wiecej)
             Return
         End If
@@ -362,6 +364,8 @@ Public Class Polaczenie
                     For w As Integer = Paczka To Math.Min(Wiersze.Count, Paczka + 500) - 1
                         Dim Pola As New List(Of String)
                         For k As Integer = 0 To Kolumny.Count - 1
+                            ' as SQL Server, a NULL takes the column's default unless the load asked for KEEP_NULLS
+                            If TypeOf Wiersze(w)(k) Is DBNull AndAlso Not Bulk_Keep_Nulls Then Pola.Add("DEFAULT") : Continue For
                             Dim p As New NpgsqlParameter("p" & Polecenie.Parameters.Count, Wiersze(w)(k))
                             If TypeOf Wiersze(w)(k) Is String OrElse TypeOf Wiersze(w)(k) Is DBNull Then p.NpgsqlDbType = NpgsqlDbType.Unknown
                             Polecenie.Parameters.Add(p)
