@@ -187,6 +187,12 @@ Public Class JKDGV_Class
             If k.DGV_Display_Format <> "" Then c.DefaultCellStyle.Format = k.DGV_Display_Format
         Next
         DGV.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+        ' Mono's AllCells does not grow a row for the lines of its wrapped cells
+        Dim Zawijane As List(Of DataGridViewColumn) = DGV.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.DefaultCellStyle.WrapMode = DataGridViewTriState.True).ToList
+        For Each w As DataGridViewRow In DGV.Rows
+            Dim Linie As Integer = Zawijane.Select(Function(c) Convert.ToString(w.Cells(c.Index).Value).Split({vbLf}, StringSplitOptions.None).Length).DefaultIfEmpty(1).Max
+            If Linie > 1 Then w.MinimumHeight = Linie * DGV.Font.Height + 9
+        Next
         Ustaw_Edycje()
         Pokaz_Sume()
     End Sub
