@@ -76,12 +76,7 @@ Public Class Eksport_Tests
     <Fact>
     Public Sub Eksport_planu_kont_z_rodzicami_typami_i_kontrahentem()
         Ustaw_Slownik("Kontrahenci", "202")
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202")
-        Na_UI(Sub()
-                  Forma.CheckBox_Rozrachunkowe.Checked = True
-                  Forma.CheckBox_Rozrachunkowe_Analityki.Checked = True
-              End Sub)
-        Kliknij(Forma.Button_Rozrachunkowe, "Tak")
+        Ustaw_Rozrachunkowe(True, "Tak", "202")
         Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Typ_konta = 'Pozabilansowe' WHERE Numer_konta = '401-01'")
         Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401", "401-01")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
@@ -95,13 +90,7 @@ Public Class Eksport_Tests
     <Fact>
     Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
         ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
-        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "ZAKUPY MATERIAŁÓW")
-        Na_UI(Sub()
-                  Forma.TextBox_Dzienniki_SymbolDziennika.Text = "ZAK"
-                  Forma.TextBox_Dzienniki_NazwaDziennika.Text = "Zakupy biurowe"
-              End Sub)
-        Kliknij(Forma.Button_Dzienniki_Symbol, "Nie")
-        Kliknij(Forma.Button_Dzienniki_Nazwa, "Nie")
+        Zmien_Dziennik("ZAKUPY MATERIAŁÓW", "ZAK", "Zakupy biurowe", "Nie", "Nie")
         Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_Dziennik_Wykonaj, "Tak")

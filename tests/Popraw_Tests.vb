@@ -44,15 +44,9 @@ Public Class Popraw_Tests
     <Fact>
     Public Sub Rozrachunkowe_ustawione_i_zdjete_z_analitykami()
         ' 202-BETA is not in Optima: loaded without a value
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202")
-        Na_UI(Sub()
-                  Forma.CheckBox_Rozrachunkowe.Checked = True
-                  Forma.CheckBox_Rozrachunkowe_Analityki.Checked = True
-              End Sub)
-        Kliknij(Forma.Button_Rozrachunkowe, "Nie")
+        Ustaw_Rozrachunkowe(True, "Nie", "202")
         Assert.Equal("Tak" & vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
-        Na_UI(Sub() Forma.CheckBox_Rozrachunkowe.Checked = False)
-        Kliknij(Forma.Button_Rozrachunkowe, "Tak")
+        Ustaw_Rozrachunkowe(False, "Tak", "202")
         Assert.Equal(vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
     End Sub
 
@@ -143,13 +137,7 @@ Public Class Popraw_Tests
 
     <Fact>
     Public Sub Zmiana_symbolu_i_nazwy_dziennika_z_naglowkami()
-        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "KASA")
-        Na_UI(Sub()
-                  Forma.TextBox_Dzienniki_SymbolDziennika.Text = "KS"
-                  Forma.TextBox_Dzienniki_NazwaDziennika.Text = "Kasa główna"
-              End Sub)
-        Kliknij(Forma.Button_Dzienniki_Symbol, "Nie")
-        Kliknij(Forma.Button_Dzienniki_Nazwa, "Tak")
+        Zmien_Dziennik("KASA", "KS", "Kasa główna", "Nie", "Tak")
         Assert.Equal({"KASA" & vbCrLf & "KS|KASA" & vbCrLf & "Kasa główna"}, Wiersze("SELECT Symbol_dziennika, Nazwa_dziennika FROM dbo.JK_JPK_KR_Dzienniki WHERE Symbol_dziennika LIKE 'KASA%'"))
         Assert.Equal({"KS"}, Wiersze("SELECT OpisDziennika FROM dbo.JK_JPK_KR_ZK_Nag WHERE NrZapisuDziennika = 'KASA/1/2026'"))
     End Sub

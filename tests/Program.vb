@@ -173,6 +173,29 @@ Public Module Program
         Kliknij(Forma.Button_Slownik, "Tak")
     End Sub
 
+    ' Sets or clears the settlement flag of the accounts and their analytics with the button,
+    ' answering the question about the ticks.
+    Public Sub Ustaw_Rozrachunkowe(Rozrachunkowe As Boolean, Odpowiedz As String, ParamArray Konta As String())
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", Konta)
+        Na_UI(Sub()
+                  Forma.CheckBox_Rozrachunkowe.Checked = Rozrachunkowe
+                  Forma.CheckBox_Rozrachunkowe_Analityki.Checked = True
+              End Sub)
+        Kliknij(Forma.Button_Rozrachunkowe, Odpowiedz)
+    End Sub
+
+    ' Gives the journal a new symbol and name with the two buttons, answering the question about
+    ' the ticks after each.
+    Public Sub Zmien_Dziennik(Dziennik As String, Symbol As String, Nazwa As String, Odpowiedz_Symbol As String, Odpowiedz_Nazwa As String)
+        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", Dziennik)
+        Na_UI(Sub()
+                  Forma.TextBox_Dzienniki_SymbolDziennika.Text = Symbol
+                  Forma.TextBox_Dzienniki_NazwaDziennika.Text = Nazwa
+              End Sub)
+        Kliknij(Forma.Button_Dzienniki_Symbol, Odpowiedz_Symbol)
+        Kliknij(Forma.Button_Dzienniki_Nazwa, Odpowiedz_Nazwa)
+    End Sub
+
     Public Function Kontrolki(Rodzic As Control) As IEnumerable(Of Control)
         Return Rodzic.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Kontrolki(c)))
     End Function
