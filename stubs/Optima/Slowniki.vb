@@ -6,12 +6,13 @@ Namespace CDNHeal
         Inherits CDNBase.Kolekcja(Of Kontrahent)
     End Class
 
+    ' Its name parts start empty, as the NOT NULL columns they are kept in.
     Public Class Kontrahent
         Inherits CDNBase.Rekord
         Public Property Akronim As String
-        Public Property Nazwa1 As String
-        Public Property Nazwa2 As String
-        Public Property Nazwa3 As String
+        Public Property Nazwa1 As String = ""
+        Public Property Nazwa2 As String = ""
+        Public Property Nazwa3 As String = ""
         Protected Overrides ReadOnly Property Tabela As String = "CDN.Kontrahenci"
         Protected Overrides ReadOnly Property Klucz As String = "Knt_KntID"
         Protected Overrides ReadOnly Property Kolumny As String() = {"Akronim=Knt_Kod", "Nazwa1=Knt_Nazwa1", "Nazwa2=Knt_Nazwa2", "Nazwa3=Knt_Nazwa3"}
