@@ -146,6 +146,9 @@ Public Module Dzienniki
                     'w przypadku bledu
                     JK_Bibliotekax_4.Module_LOG.LOG_Zapisz_do_LOGu("Błąd! (Wczytaj_Dzienniki) => " & ex.Message, "", "Ścieżka do plików LOG")
                     JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_Dzienniki) => " & ex.Message, False, "", False, False)
+                    Form1.DGV_Dzienniki.Visible = True
+                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, 11, -1, 0)
+                    Form1.TS_ProgressBar.Visible = False
                     Return "Błąd!"
                 End Try
             End If
@@ -161,6 +164,7 @@ Public Module Dzienniki
         Dim Content() As String
         ' The grid's DataSource must be a DataTable, or the cast throws.
         For Each My_Row As DataRow In CType(Form1.DGV_Dzienniki.DataSource, DataTable).Rows
+            Liczba_Wierszy = 0
             Content = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(My_Row("Nazwa_dziennika").ToString, vbNewLine, StringSplitOptions.None)
             ' A name whose first line is over 50 characters gives level 2. A symbol over 20
             ' characters does the same.

@@ -23,8 +23,9 @@ Partial Public Class Form1
             Dim __OOBid As Integer = ComboBox_OkresObrachunkowy.SelectedValue
             Dim KontoGroszowki As Object
             ' A configured technical account is checked before any line is built, so a missing
-            ' account stops the import before anything is posted.
-            If Konto_Techniczne_Groszowki <> "Zawsze pytaj".ToUpper Then
+            ' account stops the import before anything is posted. An empty setting asks later,
+            ' as "Zawsze pytaj" does.
+            If Konto_Techniczne_Groszowki <> "" And Konto_Techniczne_Groszowki <> "Zawsze pytaj".ToUpper Then
                 Try
                     KontoGroszowki = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & __OOBid & " and Acc_Numer = '" & Konto_Techniczne_Groszowki.Replace("'", "''") & "'")
                 Catch ex As Exception

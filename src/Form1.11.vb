@@ -127,7 +127,7 @@ Partial Public Class Form1
                         ' The journal symbol comes from the form's fixed journal when that option
                         ' is ticked. Otherwise it comes from RodzajDowodu or OpisDziennika, as
                         ' configured. On a miss, TryGetValue sets id_dziennika to 0.
-                        DZ_slownik.TryGetValue(IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika")).ToString.ToUpper), id_dziennika)
+                        DZ_slownik.TryGetValue(IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika"))).ToString.ToUpper, id_dziennika)
                         Dekret = JK_OPT_Sesja.CreateObject("CDN.Dekrety").AddNew
 
                         Dekret.OObId = ID_Operacji

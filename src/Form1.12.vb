@@ -219,7 +219,8 @@ Partial Public Class Form1
         ' Ledger currencies are added to the account itself and also to the parent of a suffixed
         ' account. The parent is found by dropping "_WAL" plus one more character, e.g.
         ' "201-01-_EUR" (11 chars) gives 11-1-4 = 6, "201-01". Codes are cut at the first CR, and
-        ' PLN and empty codes are ignored. STUFF removes the leading ", ". The final SELECT
+        ' PLN and empty codes are ignored, and so is the code the suffix already gave the account.
+        ' STUFF removes the leading ", ". The final SELECT
         ' returns accounts whose Waluta is longer than three characters, meaning more than one
         ' code, longest first.
         sql = "
@@ -256,7 +257,7 @@ Partial Public Class Form1
                     ) AS z2
                 ) AS src2
             ) AS cur
-            WHERE cur.konto_szukane = pk.Numer_konta
+            WHERE cur.konto_szukane = pk.Numer_konta AND cur.wal <> pk.Waluta
             FOR XML PATH(''), TYPE).value('.', 'NVARCHAR(MAX)'), 1, 2, '') AS wal
     FROM 
         dbo.JK_JPK_KR_PlanKont AS pk

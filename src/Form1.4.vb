@@ -366,10 +366,10 @@ Partial Public Class Form1
                 Dim inPartia_Str As String = String.Join(",", partia_List)
                 ' Only the text before the first CRLF is replaced, and the rest of Slownik is
                 ' kept. For example, "Old" + CRLF + "Note" becomes "<name> - pozycja słownika"
-                ' + CRLF + "Note".
+                ' + CRLF + "Note"; a value without CRLF, or none, is replaced whole.
                 Dim sql_Str As String = $"
                     UPDATE dbo.JK_JPK_KR_PlanKont
-                        SET Slownik = '{nazwaSlownika_Str} - pozycja słownika' + CHAR(13) + CHAR(10) + SUBSTRING(Slownik, CHARINDEX(CHAR(13) + CHAR(10), Slownik) + 2, LEN(Slownik))
+                        SET Slownik = '{nazwaSlownika_Str} - pozycja słownika' + CHAR(13) + CHAR(10) + ISNULL(SUBSTRING(Slownik, NULLIF(CHARINDEX(CHAR(13) + CHAR(10), Slownik), 0) + 2, LEN(Slownik)), '')
                     WHERE ID IN ({inPartia_Str});"
 
                 Tabela_WykonajPolecenie(sql_Str, False, 0)
@@ -386,7 +386,7 @@ Partial Public Class Form1
 
                 Dim sql_Str As String = $"
                     UPDATE dbo.JK_JPK_KR_PlanKont 
-                        SET Slownik = '{nazwaSlownika_Str}' + CHAR(13) + CHAR(10) + SUBSTRING(Slownik, CHARINDEX(CHAR(13) + CHAR(10), Slownik) + 2, LEN(Slownik))
+                        SET Slownik = '{nazwaSlownika_Str}' + CHAR(13) + CHAR(10) + ISNULL(SUBSTRING(Slownik, NULLIF(CHARINDEX(CHAR(13) + CHAR(10), Slownik), 0) + 2, LEN(Slownik)), '')
                     WHERE ID IN ({inPartia_Str});"
 
                 Tabela_WykonajPolecenie(sql_Str, False, 0)
@@ -430,7 +430,7 @@ Partial Public Class Form1
             Dim zaznaczoneWiero_DataRow() As DataRow = tb.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ZaznaczoneWiersze_List_IDAutoIncrement) & " ) ")
 
             ' When unchecked, an empty first line is written, which clears the flag while
-            ' keeping any text after the first CRLF.
+            ' keeping any text after the first CRLF (a value without CRLF is replaced whole).
             Dim wartoscPola_Str As String = If(CheckBox_Rozrachunkowe.Checked, "Tak", "")
             ' Sub-accounts are updated only when this box is checked; the selected account
             ' itself always is.
@@ -442,13 +442,13 @@ Partial Public Class Form1
 
                 If rozrachunkowe_BoolWybor = True Then
                     sqlPole_Str &= vbCrLf & "                        UPDATE podkonta
-                                SET podkonta.Rozrachunkowe = '" & wartoscPola_Str & "' + CHAR(13) + CHAR(10) + SUBSTRING(podkonta.Rozrachunkowe, CHARINDEX(CHAR(13) + CHAR(10), podkonta.Rozrachunkowe) + 2, LEN(podkonta.Rozrachunkowe))
+                                SET podkonta.Rozrachunkowe = '" & wartoscPola_Str & "' + CHAR(13) + CHAR(10) + ISNULL(SUBSTRING(podkonta.Rozrachunkowe, NULLIF(CHARINDEX(CHAR(13) + CHAR(10), podkonta.Rozrachunkowe), 0) + 2, LEN(podkonta.Rozrachunkowe)), '')
                         FROM dbo.JK_JPK_KR_PlanKont podkonta
                         WHERE podkonta.Numer_Konta LIKE '" & numerKonta_Str & "%' AND podkonta.Numer_Konta > '" & numerKonta_Str & "';"
                 End If
 
                 sqlPole_Str &= vbCrLf & "                        UPDATE dbo.JK_JPK_KR_PlanKont 
-                                SET Rozrachunkowe = '" & wartoscPola_Str & "' + CHAR(13) + CHAR(10) + SUBSTRING(Rozrachunkowe, CHARINDEX(CHAR(13) + CHAR(10), Rozrachunkowe) + 2, LEN(Rozrachunkowe))
+                                SET Rozrachunkowe = '" & wartoscPola_Str & "' + CHAR(13) + CHAR(10) + ISNULL(SUBSTRING(Rozrachunkowe, NULLIF(CHARINDEX(CHAR(13) + CHAR(10), Rozrachunkowe), 0) + 2, LEN(Rozrachunkowe)), '')
                         WHERE ID = " & idKonta_Str & ";"
 
 

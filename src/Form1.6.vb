@@ -60,10 +60,12 @@ Partial Public Class Form1
                 Next
 
                 ' This builds the SQL list used by both queries. For example, CRCs 12 and 34 give
-                ' "( 12,34 )". With nothing selected the text is "(  )".
+                ' "( 12,34 )". With nothing selected the text is "( NULL )", which matches no row.
                 Dim Zaznaczone_Rekordy_TXT As String = "( "
                 If Zaznaczone_Rekordy_TMP.Count > 0 Then
                     Zaznaczone_Rekordy_TXT += String.Join(",", Zaznaczone_Rekordy_TMP)
+                Else
+                    Zaznaczone_Rekordy_TXT += "NULL"
                 End If
                 Zaznaczone_Rekordy_TXT += " )"
 
@@ -206,6 +208,14 @@ Partial Public Class Form1
                                                         Form_Status_Dodaj_Opis("#PNie podano danych banku, pomijam zapis konta: " & x("Nazwa_Konta").ToString.Trim, False, "", False, False)
                                                         Wdaru_Zapisu_TMP = False
                                                     End If
+                                                Else
+                                                    ' An 8-digit segment is the bank's number itself.
+                                                    Dim Bank_OPT As OP_KASBOLib.Bank = CType(JK_OPT_Sesja.CreateObject("CDN.Banki"), OP_KASBOLib.Banki).AddNew
+                                                    Bank_OPT.Akronim = Singiel_TMP
+                                                    Bank_OPT.Numer = Singiel_TMP
+                                                    Bank_OPT.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
+                                                    Bank_OPT.Nazwa2 = Mid(x("Nazwa_Konta").ToString.Trim, 51, 50)
+                                                    Bank_OPT.Nazwa3 = Mid(x("Nazwa_Konta").ToString.Trim, 101, 50)
                                                 End If
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego banku: " & ex_TMP.Message, False, "", False, False)
@@ -257,7 +267,7 @@ Partial Public Class Form1
                                                     Else
                                                         hist.Imie1 = NazwaKontaTaBlicaString(0)
                                                     End If
-                                                    hist.Pesel = x("Nazwa_Konta").ToString.Trim
+                                                    hist.Pesel = Podzial(Podzial.Length - 1)
                                                 End If
 
                                             Catch ex_TMP As Exception
@@ -397,8 +407,8 @@ Partial Public Class Form1
                                 ' length 2, so Mid(…, 1, 6) gives "201-01".
                                 Dim NKNT_Parewt_Numer_tmp As String = Mid(x("Numer_konta"), 1, x("Numer_konta").ToString.Length - Podzial(Podzial.Length - 1).Length - 1)
                                 ' The parent is looked up in the same period by exact number. A
-                                ' failed lookup is only logged, and the row still goes on to be
-                                ' added.
+                                ' failed lookup is logged, the row gets no parent, and it still
+                                ' goes on to be added.
                                 NKNT_OPT = Konta_OPT.Item(" Acc_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue & " and  Acc_Numer = '" & NKNT_Parewt_Numer_tmp.Replace("'", "''") & "'")
                                 NKNT_Parewt_ID = NKNT_OPT.ID
                                 ' The parent's dictionary settings are kept. A child of a
@@ -408,6 +418,8 @@ Partial Public Class Form1
                                 NKNT_SlownikTyp_ID = NKNT_OPT.SlownikId
                             Catch ex_TMP As Exception
                                 Form_Status_Dodaj_Opis("#CBłąd: " & ex_TMP.Message, False, "", False, False)
+                                ' Nothing of the previous row's parent is kept.
+                                NKNT_Parewt_ID = 0 : NKNT_Slownik_ID = 0 : NKNT_SlownikTyp_ID = 0
                             End Try
 
                         Else

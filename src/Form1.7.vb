@@ -32,11 +32,10 @@ Partial Public Class Form1
                 If (Form2.CheckBox_SubKonta.Checked) Then
                     ' SUBSTRING from old length + 1 keeps whatever follows the old prefix, and the
                     ' 1000 takes the rest of the string. Example: old "201", new "202", row
-                    ' "201-1-05" becomes "202-1-05". The LIKE 'old%' filter also matches any
-                    ' number that merely starts with the same characters, such as "2010" for old
-                    ' "201".
+                    ' "201-1-05" becomes "202-1-05". Only the account and the numbers that go on
+                    ' after it with '-' or '_' match, so "2010" stays for old "201".
                     Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_PlanKont set Numer_konta = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(Numer_konta," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
-                                       " where Numer_Konta like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' ", False, 0)
+                                       " where Numer_Konta like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' and SUBSTRING(Numer_Konta + '-', " & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ", 1) in ('-', '_') ", False, 0)
                 Else
                     ' Here the WHERE is an exact match, so the SUBSTRING tail is empty and the row
                     ' simply gets the new number.
@@ -53,7 +52,7 @@ Partial Public Class Form1
                     'zmiana numeru konta
                     If (Form2.CheckBox_SubKonta.Checked) Then
                         Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_OiS set Numer_konta = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(Numer_konta," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
-                                       " where Numer_Konta like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' ", False, 0)
+                                       " where Numer_Konta like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' and SUBSTRING(Numer_Konta + '-', " & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ", 1) in ('-', '_') ", False, 0)
                     Else
                         Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_OiS set Numer_konta = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(Numer_konta," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
                                        " where Numer_Konta = '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "' ", False, 0)
@@ -71,9 +70,9 @@ Partial Public Class Form1
                         ' posting can reference the renamed account on either side or on both, and
                         ' each side needs its own WHERE.
                         Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK set KodKontaWinien = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(KodKontaWinien," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
-                                   " where KodKontaWinien like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' ", False, 0)
+                                   " where KodKontaWinien like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' and SUBSTRING(KodKontaWinien + '-', " & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ", 1) in ('-', '_') ", False, 0)
                         Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK set KodKontaMa = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(KodKontaMa," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
-                                   " where KodKontaMa like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' ", False, 0)
+                                   " where KodKontaMa like '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "%' and SUBSTRING(KodKontaMa + '-', " & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ", 1) in ('-', '_') ", False, 0)
                     Else
                         Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK set KodKontaWinien = '" & Form2.TextBox_Konto_Wynik.Text.Trim().Replace("'", "''") & "' + SUBSTRING(KodKontaWinien," & Form2.TextBox_NumerKonta_Old.Text.Trim().Length + 1 & ",1000)" &
                                    " where KodKontaWinien = '" & Form2.TextBox_NumerKonta_Old.Text.Trim().Replace("'", "''") & "' ", False, 0)
@@ -140,13 +139,12 @@ Partial Public Class Form1
                 NewNumer_Konta = Form3.JK_TextBox_NrKonta.Text.Trim()
             Else
                 ' This replaces the last segment of the selected number, so "201-1-05" with "07"
-                ' gives "201-1-07". The old number must contain a '-'.
-                NewNumer_Konta = Mid(Form3.TextBox_NumerKonta_Old.Text.Trim(), 1, InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") - 1) & "-" & Form3.JK_TextBox_NrKonta.Text.Trim()
+                ' gives "201-1-07". Beside a top-level account it is a top-level number.
+                NewNumer_Konta = If(InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") > 0, Mid(Form3.TextBox_NumerKonta_Old.Text.Trim(), 1, InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") - 1) & "-", "") & Form3.JK_TextBox_NrKonta.Text.Trim()
             End If
 
-            ' Lp is the highest numeric Lp plus one, stored as text. On an empty table MAX returns
-            ' NULL, so Lp is NULL.
-            stSQL_Insert &= " VALUES(   cast((select max(cast(lp as int))+1 from dbo.JK_JPK_KR_PlanKont) as nvarchar(10)) ,'" & NewNumer_Konta.Replace("'", "''") & "','" & Form3.JK_TextBox_NazwaKonta.Text.Trim().Replace("'", "''") & "','" & Form3.ComboBox_TypKonta.Text.Replace("'", "''") & "','" & Form3.ComboBox_Slownik.Text.Replace("'", "''") & "','" & IIf(Form3.CheckBox_Rozrachunkowe.Checked, "Tak", "") & "' )"
+            ' Lp is the highest numeric Lp plus one, stored as text; 1 on an empty table.
+            stSQL_Insert &= " VALUES(   cast((select isnull(max(cast(lp as int)), 0)+1 from dbo.JK_JPK_KR_PlanKont) as nvarchar(10)) ,'" & NewNumer_Konta.Replace("'", "''") & "','" & Form3.JK_TextBox_NazwaKonta.Text.Trim().Replace("'", "''") & "','" & Form3.ComboBox_TypKonta.Text.Replace("'", "''") & "','" & Form3.ComboBox_Slownik.Text.Replace("'", "''") & "','" & IIf(Form3.CheckBox_Rozrachunkowe.Checked, "Tak", "") & "' )"
 
             Dim stConnectionString As String = ""
             ' The database name is taken from the current connection. Split keeps only the text up
@@ -226,7 +224,7 @@ Partial Public Class Form1
             ElseIf (Form3.RadioButton_Syntetyka.Checked = True) Then
                 NewNumer_Konta = Form3.JK_TextBox_NrKonta.Text.Trim()
             Else
-                NewNumer_Konta = Mid(Form3.TextBox_NumerKonta_Old.Text.Trim(), 1, InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") - 1) & "-" & Form3.JK_TextBox_NrKonta.Text.Trim()
+                NewNumer_Konta = If(InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") > 0, Mid(Form3.TextBox_NumerKonta_Old.Text.Trim(), 1, InStrRev(Form3.TextBox_NumerKonta_Old.Text.Trim(), "-") - 1) & "-", "") & Form3.JK_TextBox_NrKonta.Text.Trim()
             End If
 
             stSQL_Insert &= " VALUES(   cast((select max(cast(lp as int))+1 from dbo.JK_JPK_KR_PlanKont) as nvarchar(10)) ,'" & NewNumer_Konta.Replace("'", "''") & "','" & Form3.JK_TextBox_NazwaKonta.Text.Trim().Replace("'", "''") & "','" & Form3.ComboBox_TypKonta.Text.Replace("'", "''") & "','" & Form3.ComboBox_Slownik.Text.Replace("'", "''") & "','" & IIf(Form3.CheckBox_Rozrachunkowe.Checked, "Tak", "") & "' )"

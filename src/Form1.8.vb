@@ -26,16 +26,17 @@ Partial Public Class Form1
             Dim Rejestr_RodzDokument_ReadWrite As String = JK_Rejestry.Rejestr_Odczytaj("Odczytuj dzinniki z pola", False).ToString.Trim.ToUpper
 
             For Each WZ As DataRow In SelectRows
-                ' Part 0 is always the imported symbol, which still matches the header rows,
-                ' whatever renames came before.
+                ' Part 0 is the imported symbol and part 1, where there is one, the symbol the
+                ' header rows hold now (the journal's or the last new one).
                 Dim ParsSymbol() As String = JK_Split(WZ("Symbol_dziennika").ToString, vbCrLf, StringSplitOptions.None)
+                Dim Symbol_Naglowkow As String = ParsSymbol(If(ParsSymbol.Length > 1, 1, 0))
 
                 If Rejestr_RodzDokument_ReadWrite = "RODZAJDOWODU" Then
                     ' Single quotes are doubled because both values are pasted into the SQL text
                     ' as literals.
-                    Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK_Nag set RODZAJDOWODU = '" & TextBox_Dzienniki_SymbolDziennika.Text.Replace("'", "''") & "' where RODZAJDOWODU = '" & ParsSymbol(0).Replace("'", "''") & "' ", False, 0)
+                    Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK_Nag set RODZAJDOWODU = '" & TextBox_Dzienniki_SymbolDziennika.Text.Replace("'", "''") & "' where RODZAJDOWODU = '" & Symbol_Naglowkow.Replace("'", "''") & "' ", False, 0)
                 Else
-                    Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK_Nag set OpisDziennika = '" & TextBox_Dzienniki_SymbolDziennika.Text.Replace("'", "''") & "' where OpisDziennika = '" & ParsSymbol(0).Replace("'", "''") & "' ", False, 0)
+                    Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK_Nag set OpisDziennika = '" & TextBox_Dzienniki_SymbolDziennika.Text.Replace("'", "''") & "' where OpisDziennika = '" & Symbol_Naglowkow.Replace("'", "''") & "' ", False, 0)
                 End If
 
                 ' The cell keeps the imported symbol in part 0 and the new one in part 1, so a
@@ -142,7 +143,8 @@ Partial Public Class Form1
                         TmpDziennik = Dziennik(" Dzi_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue &
                                                " and Dzi_Symbol = '" & Symbol.Replace("'", "''") & "' ")
 
-                        If TmpDziennik.Symbol.Trim.ToUpper <> Symbol Then
+                        ' An existing journal takes the name when it differs.
+                        If TmpDziennik.Nazwa.Trim.ToUpper <> Nazwa Then
 
                             TmpDziennik.Nazwa = Nazwa
 

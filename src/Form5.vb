@@ -315,7 +315,8 @@ Nothing
     ''' One hyphen segment is dropped to build the key. If the last segment equals the row's Waluta,
     ''' the segment before it goes, so "201-2-05-EUR" with EUR gives "201-2-EUR". Otherwise the last
     ''' segment goes, so "201-2-05" gives "201-2". Rows with an empty Mapowanie are skipped, and
-    ''' "ID: " mappings are keyed the same way. Only rows loaded in the grid are compared, so
+    ''' "ID: " mappings are keyed this way; a renumbering one by its new number alone. Only rows
+    ''' loaded in the grid are compared, so
     ''' accounts of the other dictionary type are not checked.
     ''' </summary>
     Function SprawdzUnikalnoscDGV(dgv As DataGridView) As Boolean
@@ -346,7 +347,9 @@ Nothing
                 Dim mapowanie As String = (If(row.Cells("Mapowanie").Value?.ToString(), "")).Trim()
 
                 If mapowanie.Trim() <> "" Then
-                    Dim kombinacja As String = numerKontaBezWaluty & " => " & mapowanie
+                    ' A renumbering mapping is the new account number itself, so it is compared
+                    ' whole: two accounts may not get the same number.
+                    Dim kombinacja As String = If(InStr(mapowanie, "ID: ") > 0, numerKontaBezWaluty & " => " & mapowanie, mapowanie)
 
                     If Not unikalneMapowania.Add(kombinacja) Then
                         ' The report shows the original account number, not the shortened key.
@@ -766,8 +769,9 @@ Nothing
     Private Sub Button_UsunMapowanieZaznaczone_Click(sender As Object, e As EventArgs) Handles Button_UsunMapowanieZaznaczone.Click
         Dim Zaznaczone = JKDGV_Slownik_Plik.Oddaj_Zaznaczone_Wiersze("Mapowania_ID")
         Dim mapowaniaIDs As New List(Of Integer)()
+        ' A ticked account without a mapping has no Mapowania_ID and is passed over.
         For Each rowID In Zaznaczone
-            mapowaniaIDs.Add(CInt(rowID))
+            If Not IsDBNull(rowID) Then mapowaniaIDs.Add(CInt(rowID))
         Next
 
         ' Tworzenie oddzielonego przecinkami ciągu

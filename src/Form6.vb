@@ -177,14 +177,15 @@ Public Class Form6
 
     Private Sub Button_ZapiszNoweOczyszczanie_Click(sender As Object, e As EventArgs) Handles Button_ZapiszNoweOczyszczanie.Click
         ' The search text is trimmed, so a rule can never search for leading or trailing spaces. A
-        ' search for a lone space trims to "" and is not saved at all.
+        ' search for a lone space trims to "" and is not saved at all. The new value is kept as
+        ' typed, so a separator can be replaced with a space.
         If TextBox_Szukane.Text.Trim <> "" Then
             ' Single quotes are doubled so that text such as O'Neil stays inside the T-SQL string
             ' literal. The priority comes from the control, whose range is 1 to 9999.
             Tabela_WykonajPolecenie("Insert InTo " &
                                 "dbo.JK_JPK_KR_Oczyszczanie_Mapowania " &
                                 "(Oczyszczanie_Priorytet, Oczyszczanie_Szukane, Oczyszczanie_Nowe) " &
-                                "values (" & NumericUpDown_Priorytet.Value & ", '" & TextBox_Szukane.Text.Trim.Replace("'", "''") & "', '" & TextBox_NowaWartosc.Text.Trim.Replace("'", "''") & "' )", False, 0)
+                                "values (" & NumericUpDown_Priorytet.Value & ", '" & TextBox_Szukane.Text.Trim.Replace("'", "''") & "', '" & TextBox_NowaWartosc.Text.Replace("'", "''") & "' )", False, 0)
             JKDGV_Mapowania.Odswiez_DGV(True, Nothing, False)
         End If
     End Sub
@@ -210,7 +211,7 @@ Public Class Form6
             If IsNothing(Priorytet) OrElse Priorytet = "" Then Priorytet = "9999"
             NumericUpDown_Priorytet.Value = CDec(Priorytet)
             TextBox_Szukane.Text = (DGV_Mapowania.Rows(DGV_Mapowania.SelectedCells(0).RowIndex).Cells("Oczyszczanie_Szukane").Value & "").ToString.Trim
-            TextBox_NowaWartosc.Text = (DGV_Mapowania.Rows(DGV_Mapowania.SelectedCells(0).RowIndex).Cells("Oczyszczanie_Nowe").Value & "").ToString.Trim
+            TextBox_NowaWartosc.Text = (DGV_Mapowania.Rows(DGV_Mapowania.SelectedCells(0).RowIndex).Cells("Oczyszczanie_Nowe").Value & "").ToString
             ' The update stays disabled for a row whose search text is empty, matching the rule
             ' that empty searches are never saved.
             Button_AktualizujOczyszczanie.Enabled = TextBox_Szukane.Text.Trim <> ""
@@ -392,7 +393,7 @@ Public Class Form6
                 Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_Oczyszczanie_Mapowania set " &
                                     " Oczyszczanie_Priorytet = " & NumericUpDown_Priorytet.Value & ", " &
                                     " Oczyszczanie_Szukane = '" & TextBox_Szukane.Text.Trim.Replace("'", "''") & "', " &
-                                    " Oczyszczanie_Nowe = '" & TextBox_NowaWartosc.Text.Trim.Replace("'", "''") & "' " &
+                                    " Oczyszczanie_Nowe = '" & TextBox_NowaWartosc.Text.Replace("'", "''") & "' " &
                                     " where Oczyszczanie_ID = " & DGV_Mapowania.Rows(DGV_Mapowania.SelectedCells(0).RowIndex).Cells("Oczyszczanie_ID").Value, False, 0)
                 JKDGV_Mapowania.Odswiez_DGV(True, Nothing, False)
             End If

@@ -211,6 +211,9 @@ Module JK_JPK_KR_Module
                     LOG_Zapisz_do_LOGu("Błąd! (Wczytaj_PlanKont) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_PlanKont) => " & ex.Message, False, "", False, False)
                     Wczytaj_PlanKont_New = "Błąd!"
+                    Form1.DGV_PlanKont.Visible = True
+                    SendMessage(Form1.DGV_PlanKont.Handle, 11, True, 0)
+                    Form1.TS_ProgressBar.Visible = False
                     Exit Function
                 End Try
 
@@ -398,6 +401,8 @@ Module JK_JPK_KR_Module
 
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_Dzienniki) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Wczytaj_Dzienniki = "Błąd krytyczny: " & ex.Message
+                    Form1.DGV_Dzienniki.Visible = True
+                    SendMessage(Form1.DGV_Dzienniki.Handle, 11, True, 0)
 
                 End Try
 
@@ -554,6 +559,8 @@ Module JK_JPK_KR_Module
 
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_OiS_New) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Wczytaj_OiS_New = "Błąd krytyczny: " & ex.Message
+                    Form1.DGV_OiS.Visible = True
+                    SendMessage(Form1.DGV_OiS.Handle, 11, True, 0)
 
                 End Try
 
@@ -679,6 +686,7 @@ Module JK_JPK_KR_Module
 
                 Catch ex As Exception
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_ZK Nagłówki) => " & ex.Message, "", "Ścieżka do plików LOG")
+                    Wczytaj_ZK = "Błąd: " & ex.Message
                 End Try
 
             End If
@@ -812,9 +820,10 @@ Module JK_JPK_KR_Module
                     End Using
 
 
-                    ' The success text is set only after the lines load. With no lines the
-                    ' function returns "Brak danych.", even if headers were written.
-                    Wczytaj_ZK = "Wczytano (Zapisy księgowe)."
+                    ' The success text is set only after the lines load, and not over a header
+                    ' error. With no lines the function returns "Brak danych.", even if headers
+                    ' were written.
+                    If Not Wczytaj_ZK.StartsWith("Błąd") Then Wczytaj_ZK = "Wczytano (Zapisy księgowe)."
 
                 Catch ex As Exception
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_ZK Pozycje) => " & ex.Message, "", "Ścieżka do plików LOG")

@@ -134,11 +134,13 @@ Module OiS
                                 ' Inserts go to the server in batches of 100 statements per
                                 ' command. For example, 250 accounts run as 100 + 100, and the
                                 ' remaining 50 are sent after the loop.
+                                ' The batch is cleared before it runs, so a failing batch is not
+                                ' sent again with the next rows.
                                 If strSQL_Licznik >= 100 Then
                                     SqlCommand_KR_ZOiS.CommandText = strSQL_Full.ToString
-                                    SqlCommand_KR_ZOiS.ExecuteScalar()
                                     strSQL_Full = New System.Text.StringBuilder()
                                     strSQL_Licznik = 0
+                                    SqlCommand_KR_ZOiS.ExecuteScalar()
                                 End If
 
                             Catch ex As Exception
@@ -187,6 +189,9 @@ Module OiS
                     LOG_Zapisz_do_LOGu("Błąd! (Wczytaj_OiS) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_OiS) => " & ex.Message, False, "", False, False)
                     tekst_wynikowy = "Błąd!"
+                    Form1.DGV_OiS.Visible = True
+                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, 11, True, Nothing)
+                    Form1.TS_ProgressBar.Visible = False
                     Return tekst_wynikowy
                 End Try
 
@@ -207,6 +212,7 @@ Module OiS
         Dim Obrazek() As Byte
 
         For Each row As DataRow In Tabela_OiS.Rows
+            Ilosc_Nazwa = 0
             ' Nazwa_konta may hold two names separated by a newline when an account appears twice.
             lines = JK_Split(row.Item("Nazwa_konta").ToString, vbNewLine, StringSplitOptions.None)
             ' The value is 2 when both names differ and the second is non-empty, and 1 when they

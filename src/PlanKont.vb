@@ -162,11 +162,13 @@ Public Module PlanKont
 
                                 ' Every 100 rows the built-up INSERT batch is sent as one command.
                                 ' The remainder is sent after the loop.
+                                ' The batch is cleared before it runs, so a failing batch is not
+                                ' sent again with the next rows.
                                 If Licznik_TPK >= 100 Then
                                     Command.CommandText = SB.ToString
-                                    Command.ExecuteScalar()
                                     SB = New Text.StringBuilder
                                     Licznik_TPK = 0
+                                    Command.ExecuteScalar()
                                 End If
                             Catch ex As Exception
                                 ' A failing row is logged, and the loop continues with the next
@@ -209,6 +211,9 @@ Public Module PlanKont
                     Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_PlanKont) => " & ex.Message, False, "", False, False)
 
                     C_Return = "Błąd!"
+                    Form1.DGV_PlanKont.Visible = True
+                    Form_Pusta.SendMessage(Form1.DGV_PlanKont.Handle, WM_SETREDRAW, -1, 0)
+                    Form1.TS_ProgressBar.Visible = False
                     Return C_Return
                 End Try
             End If
@@ -241,6 +246,7 @@ Public Module PlanKont
         Dim T_ConnectionString As String = "Data Source=" & _Serwer & ";Initial Catalog=" & Baza & ";" & IIf(_Serwer_Integrated_Security, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" & _Serwer_Haslo).ToString & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
         For Each TPK In DT_PlanKont.Rows
+            Status = 0
             Dzielik = JK_Split(TPK("Nazwa_konta").ToString, vbNewLine, StringSplitOptions.None)
             ' Only one part means the account had no ledger match during the load.
             If Dzielik.Length > 1 Then

@@ -50,7 +50,7 @@ Module ZapisyKsiegowe
                     Form1.TSL_Status.Text = "Wczytywanie danych..."
                     My.Application.DoEvents()
 
-                    SendMessage(Form1.DGV_ZK.Handle, WM_SETREDRAW, 0, 0)
+                    SendMessage(Form1.DGV_ZK_Nag.Handle, WM_SETREDRAW, 0, 0)
                     My.Application.DoEvents()
 
                     Dim i2zk As Integer = 0
@@ -109,11 +109,13 @@ Module ZapisyKsiegowe
                                 sbint5 += 1
                                 ' Sends 100 INSERT statements as one command. For example, 250
                                 ' headers go out as 100, 100, then 50 in the flush after the loop.
+                                ' The batch is cleared before it runs, so a failing batch is not
+                                ' sent again with the next rows.
                                 If sbint5 >= 100 Then
                                     SqlCommand5.CommandText = stringb5.ToString
-                                    SqlCommand5.ExecuteScalar()
                                     stringb5 = New Text.StringBuilder
                                     sbint5 = 0
+                                    SqlCommand5.ExecuteScalar()
                                 End If
                             Catch ex As Exception
                                 oo()
@@ -277,9 +279,9 @@ Module ZapisyKsiegowe
                                 ' Line items are sent 50 statements per command.
                                 If sbint4 >= 50 Then
                                     SqlCommand4.CommandText = cc0
-                                    SqlCommand4.ExecuteScalar()
                                     cc0 = ""
                                     sbint4 = 0
+                                    SqlCommand4.ExecuteScalar()
                                 End If
 
                             Catch ex As Exception

@@ -90,11 +90,13 @@ Public Class Eksport_Tests
     <Fact>
     Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
         ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
+        ' a journal of the company takes its new name
+        Zmien_Dziennik("BANK", "BANK", "Bank główny", "Nie", "Tak")
         Zmien_Dziennik("ZAKUPY MATERIAŁÓW", "ZAK", "Zakupy biurowe", "Nie", "Nie")
         Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_Dziennik_Wykonaj, "Tak")
-        Assert.Equal({"BANK|Dziennik bankowy", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
+        Assert.Equal({"BANK|BANK GŁÓWNY", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
     End Sub
 
     <Fact>
@@ -131,6 +133,20 @@ Public Class Eksport_Tests
               End Sub)
         Zadanie.Wait()
         Assert.Equal({"KASA/1/2025|100|Wn|200.00", "KASA/1/2025|490|Ma|200.00"}, Wiersze("SELECT n.DeN_NumerPelny, k.Acc_Numer, d.DeK_Strona, d.DeK_Kwota FROM CDN.DekretyNag n INNER JOIN CDN.DekretyElem e ON e.DeE_DeNId = n.DeN_DeNId INNER JOIN CDN.DekretyKonta d ON d.DeK_DeEId = e.DeE_DeEId INNER JOIN CDN.Konta k ON k.Acc_AccId = d.DeK_AccId WHERE n.DeN_OObId = 1 ORDER BY k.Acc_Numer"))
+        ' an empty setting asks too
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "")
+        Try
+            Zadanie = Bez_Czekania(Sub() Nacisnij(Forma.Button_OiS_Wykonaj))
+            Lista = Okno_Typu("JK_Form_Wprowadz_Lista", Zadanie)
+            Na_UI(Sub()
+                      Lista.ComboBox1.SelectedValue = "490"
+                      Lista.Przycisk_OK.PerformClick()
+                  End Sub)
+            Zadanie.Wait()
+        Finally
+            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "Zawsze pytaj")
+        End Try
+        Assert.Equal(2, Wiersze("SELECT DeN_DeNId FROM CDN.DekretyNag WHERE DeN_OObId = 1").Count)
     End Sub
 
     <Fact>

@@ -45,6 +45,19 @@ Public Class Form5_Tests
         ' a manual mapping stays when the automatic ones are replaced
         Kliknij(f.Button_AutoMapowanie, "Zastąp automatyczne i szukaj nowych")
         Assert.Equal({"202-BETA|ALFA|-1"}, Mapowania())
+        ' two accounts in other currencies that would get one number are refused
+        Zapytanie("INSERT INTO dbo.JK_JPK_KR_PlanKont (Lp, Numer_konta, Nazwa_konta, Slownik, Waluta) VALUES ('98', '202-G-EUR', 'G', 'Kontrahenci - pozycja słownika', 'EUR'), ('99', '202-G-USD', 'G', 'Kontrahenci - pozycja słownika', 'USD')")
+        Kliknij(f.Button_Plik_Odswiez)
+        For Each Numer In {"202-G-EUR", "202-G-USD"}
+            Wybierz(f.DGV_Slownik_Plik, "Numer_konta", Numer)
+            Wybierz(f.DGV_Slownik_Optima, "Pod_Kod", "BETA")
+            Kliknij(f.Button_Mapuj)
+        Next
+        Kliknij(f.Button_Zapisz, "OK")
+        Assert.Contains("Znaleziono duplikaty", Komunikaty.Last)
+        Zapytanie("DELETE FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '202-G-%'")
+        Zapytanie("DELETE FROM dbo.JK_JPK_KR_Slownik_Mapowania WHERE Mapowania_Konto LIKE '202-G-%'")
+        Kliknij(f.Button_Plik_Odswiez)
         ' saving replaces the account number in the chart, the balances and the lines
         Kliknij(f.Button_Zapisz, "Nie, nie kasuj", "OK")
         Assert.Equal({"202-ALFA"}, Wiersze("SELECT Numer_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '202-%'"))
@@ -64,9 +77,15 @@ Public Class Form5_Tests
         Kliknij(f.Button_UsunMapowanie)
         Assert.Empty(Mapowania())
         Kliknij(f.Button_Mapuj)
-        Zaznacz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA")
+        ' a ticked account without a mapping beside it
+        Zapytanie("INSERT INTO dbo.JK_JPK_KR_PlanKont (Lp, Numer_konta, Nazwa_konta, Slownik) VALUES ('98', '202-GAMMA', 'Gamma', 'Kontrahenci - pozycja słownika')")
+        Kliknij(f.Button_Plik_Odswiez)
+        Zaznacz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA", "202-GAMMA")
         Kliknij(f.Button_UsunMapowanieZaznaczone)
         Assert.Empty(Mapowania())
+        Zapytanie("DELETE FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta = '202-GAMMA'")
+        Kliknij(f.Button_Plik_Odswiez)
+        Wybierz(f.DGV_Slownik_Plik, "Numer_konta", "202-BETA")
         ' saved, the mapping by ID goes into the chart; the account keeps its number
         Kliknij(f.Button_Mapuj)
         Kliknij(f.Button_Zapisz, "Tak, skasuj", "OK")

@@ -51,9 +51,12 @@ Public Class Form6_Tests
         Wybierz(f.DGV_Mapowania, "Oczyszczanie_Szukane", "Beta")
         Na_UI(Sub() f.Button_UsunMapowanie.PerformClick())
         Assert.Equal({"Koszt materiałów|Materiały", "Zużycie|Koszt", "Kasa|Kasa główna"}, Wiersze("SELECT Oczyszczanie_Szukane, Oczyszczanie_Nowe FROM dbo.JK_JPK_KR_Oczyszczanie_Mapowania ORDER BY Oczyszczanie_ID"))
+        ' a separator replaced with a space
+        Dodaj_Regule(5, ".", " ")
         ' run the ticked rules over the chart and the balances
-        Zaznacz(f.DGV_Mapowania, "Oczyszczanie_Szukane", "Koszt materiałów", "Zużycie")
+        Zaznacz(f.DGV_Mapowania, "Oczyszczanie_Szukane", "Koszt materiałów", "Zużycie", ".")
         Na_UI(Sub() f.Button_UruchomOczyszczanie.PerformClick())
+        Assert.Equal("Beta Serwis s c ", Wiersze("SELECT Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta = '202-BETA'").Single)
         Assert.Equal("Materiały", Wiersze("SELECT Nazwa_konta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta = '401-01'").Single)
         Assert.Equal("Materiały", Wiersze("SELECT Nazwa_konta FROM dbo.JK_JPK_KR_OiS WHERE Numer_konta = '401-01'").Single)
         ' an unticked rule does not run

@@ -48,6 +48,15 @@ Public Class Popraw_Tests
         Assert.Equal("Tak" & vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
         Ustaw_Rozrachunkowe(False, "Tak", "202")
         Assert.Equal(vbCrLf, Konto("Rozrachunkowe", "202-BETA"))
+        ' an account added in Form3 holds its flag and dictionary on one line: both are replaced whole
+        Dodaj_Przez_Form3(Forma.Button_Dodaj_Konto, Sub(x)
+                                                        x.RadioButton_Syntetyka.Checked = True
+                                                        x.CheckBox_Rozrachunkowe.Checked = True
+                                                        x.ComboBox_Slownik.Text = "Kontrahenci"
+                                                    End Sub, "500", "Koszty działalności")
+        Ustaw_Rozrachunkowe(False, "Tak", "500")
+        Ustaw_Slownik("Banki", "500")
+        Assert.Equal({vbCrLf, "Banki" & vbCrLf}, {Konto("Rozrachunkowe", "500"), Konto("Slownik", "500")})
     End Sub
 
     <Fact>
@@ -71,10 +80,13 @@ Public Class Popraw_Tests
         Dodaj_Przez_Form3(Forma.Button_Dodaj_Konto, Sub(x) x.RadioButton_Syntetyka.Checked = True, "500", "Koszty działalności")
         Assert.Equal("Energia", Konto("Nazwa_konta", "401-8"))
         Assert.Equal("Koszty działalności", Konto("Nazwa_konta", "500"))
+        ' on the level of a selected top-level account: a top-level account
+        Dodaj_Przez_Form3(Forma.Button_Dodaj_Konto, Sub(x) x.RadioButton_TenSamPoziom.Checked = True, "600", "Inne", "401")
+        Assert.Equal("Inne", Konto("Nazwa_konta", "600"))
     End Sub
 
-    Private Sub Dodaj_Przez_Form3(Przycisk As Button, Poziom As Action(Of Form3), Numer As String, Nazwa As String)
-        Wybierz(Forma.DGV_PlanKont, "Numer_konta", "401-01")
+    Private Sub Dodaj_Przez_Form3(Przycisk As Button, Poziom As Action(Of Form3), Numer As String, Nazwa As String, Optional Wybrane As String = "401-01")
+        Wybierz(Forma.DGV_PlanKont, "Numer_konta", Wybrane)
         Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Przycisk))
         Dim f As Form3 = Okno("Form3", Zadanie)
         Na_UI(Sub()
@@ -97,6 +109,8 @@ Public Class Popraw_Tests
         Na_UI(Sub() Forma.DGV_PlanKont.ClearSelection())
         Kliknij(Forma.Button_Edytuj_Konto, "OK")
         Assert.Contains("Zaznacz konto do zmiany!", Komunikaty.Last)
+        ' an account whose number only starts with the same digits
+        Zapytanie("INSERT INTO dbo.JK_JPK_KR_PlanKont (Lp, Numer_konta, Nazwa_konta) VALUES ('99', '4010', 'Inne')")
         Wybierz(Forma.DGV_PlanKont, "Numer_konta", "401")
         Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_Edytuj_Konto))
         Dim f As Form2 = Okno("Form2", Zadanie)
@@ -113,6 +127,7 @@ Public Class Popraw_Tests
         Zadanie.Wait()
         Assert.Equal("Usługi obce", Konto("Nazwa_konta", "402"))
         Assert.Equal("Zużycie materiałów", Konto("Nazwa_konta", "402-01"))
+        Assert.Equal("Inne", Konto("Nazwa_konta", "4010"))
         Assert.Equal({"402-01"}, Wiersze("SELECT Numer_konta FROM dbo.JK_JPK_KR_OiS WHERE Numer_konta LIKE '40%'"))
         Assert.Equal({"402-01"}, Wiersze("SELECT KodKontaWinien FROM dbo.JK_JPK_KR_ZK WHERE KodKontaWinien LIKE '40%'"))
     End Sub
@@ -140,6 +155,9 @@ Public Class Popraw_Tests
         Zmien_Dziennik("KASA", "KS", "Kasa główna", "Nie", "Tak")
         Assert.Equal({"KASA" & vbCrLf & "KS|KASA" & vbCrLf & "Kasa główna"}, Wiersze("SELECT Symbol_dziennika, Nazwa_dziennika FROM dbo.JK_JPK_KR_Dzienniki WHERE Symbol_dziennika LIKE 'KASA%'"))
         Assert.Equal({"KS"}, Wiersze("SELECT OpisDziennika FROM dbo.JK_JPK_KR_ZK_Nag WHERE NrZapisuDziennika = 'KASA/1/2026'"))
+        ' renamed again, the headers follow
+        Zmien_Dziennik("KASA", "KG", "Kasa główna", "Nie", "Tak")
+        Assert.Equal({"KG"}, Wiersze("SELECT OpisDziennika FROM dbo.JK_JPK_KR_ZK_Nag WHERE NrZapisuDziennika = 'KASA/1/2026'"))
     End Sub
 
     <Fact>

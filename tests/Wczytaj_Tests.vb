@@ -56,6 +56,10 @@ Public Class Wczytaj_Tests
         Kliknij(Forma.Button_Dodaj_Brakujace_Waluty, "Tak, dodaj subanalityki walutowe")
         Assert.Equal({"131_EUR|EUR", "131_PLN|PLN", "131_USD|USD"}, Wiersze("SELECT Numer_konta, Waluta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '131_%' ORDER BY Numer_konta"))
         Assert.Equal({"131_EUR|EUR", "131_USD|USD"}, Wiersze("SELECT KodKontaWinien, KodWalutyWinien FROM dbo.JK_JPK_KR_ZK WHERE KodKontaWinien LIKE '131%' ORDER BY KodKontaWinien"))
+        ' run again, a sub-account with entries in its own currency is not one of several currencies
+        Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_Dodaj_Brakujace_Waluty))
+        If Not Zadanie.Wait(TimeSpan.FromSeconds(30)) Then Odpowiedz_W_Oknie("JK_Komunikat", "Nie dodawaj", Zadanie) : Zadanie.Wait()
+        Assert.Equal({"131_EUR|EUR", "131_PLN|PLN", "131_USD|USD"}, Wiersze("SELECT Numer_konta, Waluta FROM dbo.JK_JPK_KR_PlanKont WHERE Numer_konta LIKE '131_%' ORDER BY Numer_konta"))
     End Sub
 
     <Fact>
