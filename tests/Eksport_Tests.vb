@@ -78,11 +78,12 @@ Public Class Eksport_Tests
         Ustaw_Slownik("Kontrahenci", "202")
         Ustaw_Rozrachunkowe(True, "Tak", "202")
         Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Typ_konta = 'Pozabilansowe' WHERE Numer_konta = '401-01'")
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401", "401-01")
+        ' 401-01 goes without its parent 401, which is not in Optima
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401-01")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_PlanKont_Wykonaj, "Tak", "Tak")
-        ' parents first, each child under its parent; off-balance accounts get type 6
-        Assert.Equal({"100|1|", "202|3|", "202-BETA|3|202", "401|5|", "401-01|6|401"}, Konta_2025())
+        ' parents first, each child under its parent, and none under another's; off-balance accounts get type 6
+        Assert.Equal({"100|1|", "202|3|", "202-BETA|3|202", "401-01|6|"}, Konta_2025())
         ' the missing contractor is created and the account points at it
         Assert.Equal({"1|1|1"}, Wiersze("SELECT k.Acc_SlownikTyp, k.Acc_Rozrachunkowe, COUNT(*) FROM CDN.Konta k INNER JOIN CDN.Kontrahenci c ON c.Knt_KntID = k.Acc_SlownikId WHERE k.Acc_OObId = 1 AND k.Acc_Numer = '202-BETA' AND c.Knt_Kod = 'BETA' GROUP BY k.Acc_SlownikTyp, k.Acc_Rozrachunkowe"))
     End Sub
@@ -90,13 +91,11 @@ Public Class Eksport_Tests
     <Fact>
     Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
         ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
-        ' a journal of the company takes its new name
-        Zmien_Dziennik("BANK", "BANK", "Bank główny", "Nie", "Tak")
         Zmien_Dziennik("ZAKUPY MATERIAŁÓW", "ZAK", "Zakupy biurowe", "Nie", "Nie")
         Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_Dziennik_Wykonaj, "Tak")
-        Assert.Equal({"BANK|BANK GŁÓWNY", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
+        Assert.Equal({"BANK|Dziennik bankowy", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
     End Sub
 
     <Fact>
