@@ -124,6 +124,20 @@ Public Class Eksport_Tests
                   Forma.ComboBox_OiS_Dziennik.Text = "KASA"
               End Sub)
         ' with the default setting "Zawsze pytaj" the user picks the technical account
+        PK_z_kontem_technicznym_490()
+        Assert.Equal({"KASA/1/2025|100|Wn|200.00", "KASA/1/2025|490|Ma|200.00"}, Wiersze("SELECT n.DeN_NumerPelny, k.Acc_Numer, d.DeK_Strona, d.DeK_Kwota FROM CDN.DekretyNag n INNER JOIN CDN.DekretyElem e ON e.DeE_DeNId = n.DeN_DeNId INNER JOIN CDN.DekretyKonta d ON d.DeK_DeEId = e.DeE_DeEId INNER JOIN CDN.Konta k ON k.Acc_AccId = d.DeK_AccId WHERE n.DeN_OObId = 1 ORDER BY k.Acc_Numer"))
+        ' an empty setting asks too
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "")
+        Try
+            PK_z_kontem_technicznym_490()
+        Finally
+            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "Zawsze pytaj")
+        End Try
+        Assert.Equal(2, Wiersze("SELECT DeN_DeNId FROM CDN.DekretyNag WHERE DeN_OObId = 1").Count)
+    End Sub
+
+    ' Generates the PK and picks the account 490 in the list of technical accounts it asks for.
+    Private Sub PK_z_kontem_technicznym_490()
         Dim Zadanie As Task = Bez_Czekania(Sub() Nacisnij(Forma.Button_OiS_Wykonaj))
         Dim Lista As JK_Bibliotekax_4.JK_Form_Wprowadz_Lista = Okno_Typu("JK_Form_Wprowadz_Lista", Zadanie)
         Na_UI(Sub()
@@ -131,21 +145,6 @@ Public Class Eksport_Tests
                   Lista.Przycisk_OK.PerformClick()
               End Sub)
         Zadanie.Wait()
-        Assert.Equal({"KASA/1/2025|100|Wn|200.00", "KASA/1/2025|490|Ma|200.00"}, Wiersze("SELECT n.DeN_NumerPelny, k.Acc_Numer, d.DeK_Strona, d.DeK_Kwota FROM CDN.DekretyNag n INNER JOIN CDN.DekretyElem e ON e.DeE_DeNId = n.DeN_DeNId INNER JOIN CDN.DekretyKonta d ON d.DeK_DeEId = e.DeE_DeEId INNER JOIN CDN.Konta k ON k.Acc_AccId = d.DeK_AccId WHERE n.DeN_OObId = 1 ORDER BY k.Acc_Numer"))
-        ' an empty setting asks too
-        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "")
-        Try
-            Zadanie = Bez_Czekania(Sub() Nacisnij(Forma.Button_OiS_Wykonaj))
-            Lista = Okno_Typu("JK_Form_Wprowadz_Lista", Zadanie)
-            Na_UI(Sub()
-                      Lista.ComboBox1.SelectedValue = "490"
-                      Lista.Przycisk_OK.PerformClick()
-                  End Sub)
-            Zadanie.Wait()
-        Finally
-            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Konto dla zapisu technicznego", "Zawsze pytaj")
-        End Try
-        Assert.Equal(2, Wiersze("SELECT DeN_DeNId FROM CDN.DekretyNag WHERE DeN_OObId = 1").Count)
     End Sub
 
     <Fact>
