@@ -31,6 +31,9 @@ Public Class Eksport_Tests
         Zapytanie("DELETE FROM CDN.Konta WHERE Acc_OObId = 1 AND Acc_Numer <> '100'")
         Zapytanie("DELETE FROM CDN.Dzienniki WHERE Dzi_OObId = 1 AND Dzi_Symbol NOT IN ('BANK', 'KASA')")
         Zapytanie("DELETE FROM CDN.Kontrahenci WHERE Knt_Kod <> 'ALFA'")
+        Zapytanie("DELETE FROM CDN.BnkNazwy WHERE BNa_Akronim <> 'PKO'")
+        Zapytanie("DELETE FROM CDN.Pracidx WHERE PRI_Kod <> 'KOWALSKI'")
+        Zapytanie("UPDATE CDN.Dzienniki SET Dzi_Nazwa = 'Dziennik kasowy' WHERE Dzi_OObId = 1 AND Dzi_Symbol = 'KASA'")
         If Wiersze("SELECT Acc_AccId FROM CDN.Konta WHERE Acc_OObId = 1 AND Acc_Numer = '100'").Count = 0 Then
             Zapytanie("INSERT INTO CDN.Konta (Acc_OObId, Acc_Numer, Acc_NumerIdx, Acc_Segment, Acc_Nazwa, Acc_TypKonta) VALUES (1, '100', '100', '100', 'Kasa', 1)")
         End If
@@ -75,27 +78,44 @@ Public Class Eksport_Tests
 
     <Fact>
     Public Sub Eksport_planu_kont_z_rodzicami_typami_i_kontrahentem()
+        ' a bank's account by its 8-digit number and an employee's by PESEL, as a file gives them
+        Zapytanie("INSERT INTO dbo.JK_JPK_KR_PlanKont (Lp, Numer_konta, Nazwa_konta, Typ_konta, CRC) VALUES ('90', '131-11402004', 'mBank', 'Aktywa', 9001), ('91', '234-85010112345', 'Nowak Anna', 'Aktywa-pasywa', 9002)")
+        Na_UI(Sub() JK_JPK_KR_Module.JKDGV_PlanKont.Odswiez_DGV(True, Nothing, False))
+        Ustaw_Slownik("Banki", "131")
+        Ustaw_Slownik("Pracownicy i wspólnicy", "234")
         Ustaw_Slownik("Kontrahenci", "202")
         Ustaw_Rozrachunkowe(True, "Tak", "202")
         Zapytanie("UPDATE dbo.JK_JPK_KR_PlanKont SET Typ_konta = 'Pozabilansowe' WHERE Numer_konta = '401-01'")
         ' 401-01 goes without its parent 401, which is not in Optima
-        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401-01")
+        Zaznacz(Forma.DGV_PlanKont, "Numer_konta", "202", "202-BETA", "401-01", "131-11402004", "234-85010112345")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
-        Kliknij(Forma.Button_PlanKont_Wykonaj, "Tak", "Tak")
+        JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Pracownicy i wspólnicy - pozycja słownika - rozpoznaj wg.", "numeru Pesel")
+        Try
+            Kliknij(Forma.Button_PlanKont_Wykonaj, "Tak", "Tak")
+        Finally
+            JK_Bibliotekax_4.JK_Rejestry.Rejestr_Zapisz("Pracownicy i wspólnicy - pozycja słownika - rozpoznaj wg.", "kodu (akronimu) pracownika")
+        End Try
         ' parents first, each child under its parent, and none under another's; off-balance accounts get type 6
-        Assert.Equal({"100|1|", "202|3|", "202-BETA|3|202", "401-01|6|"}, Konta_2025())
+        Assert.Equal({"100|1|", "131-11402004|1|", "202|3|", "202-BETA|3|202", "234-85010112345|3|", "401-01|6|"}, Konta_2025())
         ' the missing contractor is created and the account points at it
         Assert.Equal({"1|1|1"}, Wiersze("SELECT k.Acc_SlownikTyp, k.Acc_Rozrachunkowe, COUNT(*) FROM CDN.Konta k INNER JOIN CDN.Kontrahenci c ON c.Knt_KntID = k.Acc_SlownikId WHERE k.Acc_OObId = 1 AND k.Acc_Numer = '202-BETA' AND c.Knt_Kod = 'BETA' GROUP BY k.Acc_SlownikTyp, k.Acc_Rozrachunkowe"))
+        ' so are the missing bank and employee, found again by the number and the PESEL
+        Assert.Equal({"131-11402004|2|11402004", "234-85010112345|3|85010112345"}, Wiersze("SELECT k.Acc_Numer, k.Acc_SlownikTyp, ISNULL(b.BNa_Numer, p.PRI_Pesel) FROM CDN.Konta k LEFT OUTER JOIN CDN.BnkNazwy b ON k.Acc_SlownikTyp = 2 AND b.BNa_BNaId = k.Acc_SlownikId LEFT OUTER JOIN CDN.Pracidx p ON k.Acc_SlownikTyp = 3 AND p.PRI_PraId = k.Acc_SlownikId WHERE k.Acc_OObId = 1 AND k.Acc_SlownikTyp IN (2, 3) ORDER BY k.Acc_Numer"))
     End Sub
 
     <Fact>
     Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
+        ' KASA gets a new name only; "Tak" clears the ticks
+        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "KASA")
+        Na_UI(Sub() Forma.TextBox_Dzienniki_NazwaDziennika.Text = "Kasa główna")
+        Kliknij(Forma.Button_Dzienniki_Nazwa, "Tak")
         ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
         Zmien_Dziennik("ZAKUPY MATERIAŁÓW", "ZAK", "Zakupy biurowe", "Nie", "Nie")
-        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK")
+        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK", "KASA")
         Na_UI(Sub() Forma._Czy_Wersja_Demo = False)
         Kliknij(Forma.Button_Dziennik_Wykonaj, "Tak")
-        Assert.Equal({"BANK|Dziennik bankowy", "KASA|Dziennik kasowy", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
+        ' an existing journal whose name differs takes the new name
+        Assert.Equal({"BANK|Dziennik bankowy", "KASA|KASA GŁÓWNA", "ZAK|ZAKUPY BIUROWE"}, Wiersze("SELECT Dzi_Symbol, Dzi_Nazwa FROM CDN.Dzienniki WHERE Dzi_OObId = 1 ORDER BY Dzi_Symbol"))
     End Sub
 
     <Fact>
