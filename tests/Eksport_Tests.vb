@@ -105,10 +105,8 @@ Public Class Eksport_Tests
 
     <Fact>
     Public Sub Eksport_dziennikow_zaklada_brakujace_z_nowym_symbolem_i_nazwa()
-        ' KASA gets a new name only; "Tak" clears the ticks
-        Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "KASA")
-        Na_UI(Sub() Forma.TextBox_Dzienniki_NazwaDziennika.Text = "Kasa główna")
-        Kliknij(Forma.Button_Dzienniki_Nazwa, "Tak")
+        ' KASA keeps its symbol and gets a new name; the last "Tak" clears the ticks
+        Zmien_Dziennik("KASA", "KASA", "Kasa główna", "Nie", "Tak")
         ' the journal is renamed first (symbol and name); "Nie" keeps it ticked
         Zmien_Dziennik("ZAKUPY MATERIAŁÓW", "ZAK", "Zakupy biurowe", "Nie", "Nie")
         Zaznacz(Forma.DGV_Dzienniki, "Symbol_dziennika", "BANK", "KASA")
