@@ -16,9 +16,9 @@ Public Module Dzienniki
                     Form1.TSL_Status.Text = "Wczytywanie danych..."
                     Form1.DGV_Dzienniki.Visible = False
                     My.Application.DoEvents()
-                    ' Message 11 is WM_SETREDRAW; wParam 0 stops the grid repainting while rows
+                    ' WM_SETREDRAW with wParam 0 stops the grid repainting while rows
                     ' are loaded, and the call after the loop turns it back on.
-                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, 11, 0, 0)
+                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, 0, 0)
 
                     ' Only journals of the accounting period chosen in the combo box are read, so
                     ' each ledger is compared within that period.
@@ -137,7 +137,7 @@ Public Module Dzienniki
                         Next
                     End Using
                     Form1.DGV_Dzienniki.Visible = True
-                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, 11, -1, 0)
+                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, -1, 0)
                     Form1.TSL_Status.Text = ""
                     My.Application.DoEvents()
                     JKDGV_Dzienniki.Odswiez_DGV(True, Nothing, False)
@@ -147,7 +147,7 @@ Public Module Dzienniki
                     JK_Bibliotekax_4.Module_LOG.LOG_Zapisz_do_LOGu("Błąd! (Wczytaj_Dzienniki) => " & ex.Message, "", "Ścieżka do plików LOG")
                     JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_Dzienniki) => " & ex.Message, False, "", False, False)
                     Form1.DGV_Dzienniki.Visible = True
-                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, 11, -1, 0)
+                    JK_Bibliotekax_4.Form_Pusta.SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, -1, 0)
                     Form1.TS_ProgressBar.Visible = False
                     Return "Błąd!"
                 End Try

@@ -48,7 +48,7 @@ Module JK_JPK_KR_Module
 
 
                     ' This call is paired with the same call passing True after the bulk insert.
-                    SendMessage(Form1.DGV_PlanKont.Handle, 11, False, 0)
+                    SendMessage(Form1.DGV_PlanKont.Handle, WM_SETREDRAW, False, 0)
 
 
                     ' Odczyt konfiguracji z rejestru
@@ -203,7 +203,7 @@ Module JK_JPK_KR_Module
 
 
                     Form1.DGV_PlanKont.Visible = True
-                    SendMessage(Form1.DGV_PlanKont.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_PlanKont.Handle, WM_SETREDRAW, True, 0)
                     JKDGV_PlanKont.Odswiez_DGV(True, Nothing, False)
                     Wczytaj_PlanKont_New = "Wczytano (Plan Kont)."
 
@@ -212,7 +212,7 @@ Module JK_JPK_KR_Module
                     Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_PlanKont) => " & ex.Message, False, "", False, False)
                     Wczytaj_PlanKont_New = "Błąd!"
                     Form1.DGV_PlanKont.Visible = True
-                    SendMessage(Form1.DGV_PlanKont.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_PlanKont.Handle, WM_SETREDRAW, True, 0)
                     Form1.TS_ProgressBar.Visible = False
                     Exit Function
                 End Try
@@ -242,7 +242,7 @@ Module JK_JPK_KR_Module
                     Form1.DGV_Dzienniki.Visible = False
                     My.Application.DoEvents()
 
-                    SendMessage(Form1.DGV_Dzienniki.Handle, 11, False, 0)
+                    SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, False, 0)
 
                     ' 1. Pobranie i bufor bazy
 
@@ -389,7 +389,7 @@ Module JK_JPK_KR_Module
                     Form1.DGV_Dzienniki.Visible = True
 
                     ' Odblokuj kontrolkę
-                    SendMessage(Form1.DGV_Dzienniki.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, True, 0)
                     Form1.TSL_Status.Text = ""
 
                     My.Application.DoEvents()
@@ -402,7 +402,7 @@ Module JK_JPK_KR_Module
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_Dzienniki) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Wczytaj_Dzienniki = "Błąd krytyczny: " & ex.Message
                     Form1.DGV_Dzienniki.Visible = True
-                    SendMessage(Form1.DGV_Dzienniki.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_Dzienniki.Handle, WM_SETREDRAW, True, 0)
 
                 End Try
 
@@ -428,7 +428,7 @@ Module JK_JPK_KR_Module
                     Form1.DGV_OiS.Visible = False
                     My.Application.DoEvents()
 
-                    SendMessage(Form1.DGV_OiS.Handle, 11, False, 0)
+                    SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, False, 0)
 
                     ' Pobranie kont z bazy
                     Dim Tabela_SprawdzKonta As DataTable = Tabela_Select("Acc_Numer, Acc_Nazwa, Acc_Rozrachunkowe, Acc_Slownik, Acc_TypKonta", "cdn.Konta", " Acc_OObId = " & Form1.ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
@@ -547,7 +547,7 @@ Module JK_JPK_KR_Module
                     Form1.DGV_OiS.Visible = True
 
                     ' Odblokuj kontrolkę
-                    SendMessage(Form1.DGV_OiS.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, True, 0)
                     Form1.TSL_Status.Text = ""
 
                     My.Application.DoEvents()
@@ -560,7 +560,7 @@ Module JK_JPK_KR_Module
                     LOG_Zapisz_do_LOGu("Błąd krytyczny! (Wczytaj_OiS_New) => " & ex.Message, "", "Ścieżka do plików LOG")
                     Wczytaj_OiS_New = "Błąd krytyczny: " & ex.Message
                     Form1.DGV_OiS.Visible = True
-                    SendMessage(Form1.DGV_OiS.Handle, 11, True, 0)
+                    SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, True, 0)
 
                 End Try
 
@@ -601,7 +601,7 @@ Module JK_JPK_KR_Module
 
                     ' Only DGV_ZK gets this call, matched by the True call near the end of the
                     ' function.
-                    SendMessage(Form1.DGV_ZK.Handle, 11, False, 0)
+                    SendMessage(Form1.DGV_ZK.Handle, WM_SETREDRAW, False, 0)
 
 
                     ' Headers and lines load in separate Try blocks, so a header failure does not
@@ -837,7 +837,7 @@ Module JK_JPK_KR_Module
         Form1.DGV_ZK.Visible = True
         Form1.DGV_ZK_Nag.Visible = True
         Form1.SplitContainer1.Visible = True
-        SendMessage(Form1.DGV_ZK.Handle, 11, True, 0)
+        SendMessage(Form1.DGV_ZK.Handle, WM_SETREDRAW, True, 0)
         Form1.TSL_Status.Text = ""
         My.Application.DoEvents()
 

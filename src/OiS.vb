@@ -37,7 +37,7 @@ Module OiS
                     My.Application.DoEvents()
 
                     'Wyłącz odświeżanie
-                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, 11, False, Nothing)
+                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, False, Nothing)
 
                     DataTable_Konta = Tabela_Select("Acc_Numer, Acc_Nazwa, Acc_Rozrachunkowe, Acc_Slownik, Acc_TypKonta", "cdn.Konta", " Acc_OObId = " & Form1.ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
                     My.Application.DoEvents()
@@ -175,7 +175,7 @@ Module OiS
                     End Using
 
                     Form1.DGV_OiS.Visible = True
-                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, 11, True, Nothing)
+                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, True, Nothing)
 
                     Form1.TSL_Status.Text = ""
                     My.Application.DoEvents()
@@ -190,7 +190,7 @@ Module OiS
                     Form_Status_Dodaj_Opis("#CBłąd! (Wczytaj_OiS) => " & ex.Message, False, "", False, False)
                     tekst_wynikowy = "Błąd!"
                     Form1.DGV_OiS.Visible = True
-                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, 11, True, Nothing)
+                    Form_Pusta.SendMessage(Form1.DGV_OiS.Handle, WM_SETREDRAW, True, Nothing)
                     Form1.TS_ProgressBar.Visible = False
                     Return tekst_wynikowy
                 End Try
