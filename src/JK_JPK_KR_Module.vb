@@ -56,11 +56,11 @@ Module JK_JPK_KR_Module
 
                     ' 1. Pobranie danych z bazy i utworzenie słownika
                     Dim Tabela_SprawdzKonta As DataTable = Tabela_Select("Acc_Numer, Acc_Nazwa, Acc_Rozrachunkowe, Acc_Slownik, Acc_TypKonta", "cdn.Konta", " Acc_OObId = " & Form1.ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
-                    Dim slownikDanychJPK As New Dictionary(Of String, DataRow)
+                    Dim slownikKontOPT As New Dictionary(Of String, DataRow)
                     For Each row As DataRow In Tabela_SprawdzKonta.Rows
                         Dim key As String = row("Acc_Numer")?.ToString?.Trim?.ToUpper
-                        If key IsNot Nothing AndAlso Not slownikDanychJPK.ContainsKey(key) Then
-                            slownikDanychJPK.Add(key, row)
+                        If key IsNot Nothing AndAlso Not slownikKontOPT.ContainsKey(key) Then
+                            slownikKontOPT.Add(key, row)
                         End If
                     Next
 
@@ -74,9 +74,9 @@ Module JK_JPK_KR_Module
 
 
                     ' 2. Przygotowanie listy i sortowanie
-                    Dim posortowaneProductsJPK As List(Of JK_Struktury.JK_JPK_KR_Class.ZOiS_Class) = (From z In JK_JPK_KR.ZOiSy Order By z.KodKonta).ToList()
+                    Dim posortowaneKontaJPK As List(Of JK_Struktury.JK_JPK_KR_Class.ZOiS_Class) = (From z In JK_JPK_KR.ZOiSy Order By z.KodKonta).ToList()
 
-                    Dim LicznikMax As Integer = posortowaneProductsJPK.Count
+                    Dim LicznikMax As Integer = posortowaneKontaJPK.Count
                     Dim Licznik As Integer = 0
 
 
@@ -85,7 +85,7 @@ Module JK_JPK_KR_Module
                     Tabela_PlanKont_New.BeginLoadData()
 
 
-                    For Each Konto As JK_Struktury.JK_JPK_KR_Class.ZOiS_Class In posortowaneProductsJPK
+                    For Each Konto As JK_Struktury.JK_JPK_KR_Class.ZOiS_Class In posortowaneKontaJPK
 
                         Licznik += 1
                         ' The status text and DoEvents run only every 5000 rows. For 12000
@@ -113,39 +113,39 @@ Module JK_JPK_KR_Module
                         ' The lookup key is upper-cased like the dictionary keys, so matching
                         ' ignores case.
                         Dim klucz As String = Konto.KodKonta?.ToUpper
-                        If slownikDanychJPK.ContainsKey(klucz) Then
+                        If slownikKontOPT.ContainsKey(klucz) Then
 
-                            Dim Row_KP As DataRow = slownikDanychJPK(klucz)
+                            Dim Wiersz_OPT As DataRow = slownikKontOPT(klucz)
 
 
-                            Dim Naz_JPK As String = Row_KP("Acc_Nazwa")?.ToString
-                            If Not String.Equals(wiersz("Nazwa_konta").ToString, Naz_JPK, StringComparison.OrdinalIgnoreCase) Then flag_KolorujWiersz = True
+                            Dim Nazwa_OPT As String = Wiersz_OPT("Acc_Nazwa")?.ToString
+                            If Not String.Equals(wiersz("Nazwa_konta").ToString, Nazwa_OPT, StringComparison.OrdinalIgnoreCase) Then flag_KolorujWiersz = True
                             ' For a matched account, the cell holds the JPK value on the first
                             ' line and the system value on the second.
-                            wiersz("Nazwa_konta") = wiersz("Nazwa_konta").ToString + vbNewLine + Naz_JPK
+                            wiersz("Nazwa_konta") = wiersz("Nazwa_konta").ToString + vbNewLine + Nazwa_OPT
 
                             ' Convert.ToInt32 throws on a DBNull type. That ends the whole load
                             ' through the outer Catch, because this loop has no per-row Try.
-                            Dim TypKonta_JPK_O As Integer = Convert.ToInt32(Row_KP("Acc_TypKonta"))
-                            Dim TypKonta_JPK_N As String = ""
+                            Dim TypKonta_OPT_Kod As Integer = Convert.ToInt32(Wiersz_OPT("Acc_TypKonta"))
+                            Dim TypKonta_OPT_Nazwa As String = ""
                             ' Any code not listed leaves an empty label. The comparison below then
                             ' flags the row unless the JPK type is empty too.
-                            Select Case TypKonta_JPK_O
-                                Case 1 : TypKonta_JPK_N = "Aktywa"
-                                Case 2 : TypKonta_JPK_N = "Pasywa"
-                                Case 3 : TypKonta_JPK_N = "Aktywa-pasywa"
-                                Case 4 : TypKonta_JPK_N = "Przychody"
-                                Case 5 : TypKonta_JPK_N = "Koszty"
-                                Case 7 : TypKonta_JPK_N = "Przychody-koszty"
-                                Case 6 : TypKonta_JPK_N = "Pozabilansowe"
+                            Select Case TypKonta_OPT_Kod
+                                Case 1 : TypKonta_OPT_Nazwa = "Aktywa"
+                                Case 2 : TypKonta_OPT_Nazwa = "Pasywa"
+                                Case 3 : TypKonta_OPT_Nazwa = "Aktywa-pasywa"
+                                Case 4 : TypKonta_OPT_Nazwa = "Przychody"
+                                Case 5 : TypKonta_OPT_Nazwa = "Koszty"
+                                Case 7 : TypKonta_OPT_Nazwa = "Przychody-koszty"
+                                Case 6 : TypKonta_OPT_Nazwa = "Pozabilansowe"
                             End Select
-                            If Not String.Equals(wiersz("Typ_konta").ToString, TypKonta_JPK_N, StringComparison.OrdinalIgnoreCase) Then flag_KolorujWiersz = True
+                            If Not String.Equals(wiersz("Typ_konta").ToString, TypKonta_OPT_Nazwa, StringComparison.OrdinalIgnoreCase) Then flag_KolorujWiersz = True
 
-                            wiersz("Typ_konta") = wiersz("Typ_konta").ToString + vbNewLine + TypKonta_JPK_N
+                            wiersz("Typ_konta") = wiersz("Typ_konta").ToString + vbNewLine + TypKonta_OPT_Nazwa
 
 
-                            Dim Rozrachunkowe_JPK As Integer = Convert.ToInt32(Row_KP("Acc_Rozrachunkowe"))
-                            If Rozrachunkowe_JPK = 1 Then
+                            Dim Rozrachunkowe_OPT As Integer = Convert.ToInt32(Wiersz_OPT("Acc_Rozrachunkowe"))
+                            If Rozrachunkowe_OPT = 1 Then
                                 flag_KolorujWiersz = True
                                 ' The leading newline puts the value on the second line, level
                                 ' with the system values in the other columns. Accounts with no
@@ -158,7 +158,7 @@ Module JK_JPK_KR_Module
 
                             ' Only codes 1 and 3 produce a label and a flag; any other value
                             ' leaves Slownik unset.
-                            Select Case Convert.ToInt32(Row_KP("Acc_Slownik"))
+                            Select Case Convert.ToInt32(Wiersz_OPT("Acc_Slownik"))
                                 Case 1 : flag_KolorujWiersz = True : wiersz("Slownik") = vbNewLine + "Kontrahenci"
                                 Case 3 : flag_KolorujWiersz = True : wiersz("Slownik") = vbNewLine + "Pracownicy"
                             End Select
@@ -180,10 +180,10 @@ Module JK_JPK_KR_Module
                     ' The bulk copy opens its own connection built from the server settings,
                     ' taking only the database name from the main connection. The command-timeout
                     ' setting is reused as the connect timeout.
-                    Dim connectionString_SQLBlukCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+                    Dim connectionString_SQLBulkCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
                     ' Wykonanie BulkInsert
-                    Using connection As New SqlConnection(connectionString_SQLBlukCopy)
+                    Using connection As New SqlConnection(connectionString_SQLBulkCopy)
                         connection.Open()
                         Using bulkCopy As New SqlBulkCopy(connection)
                             bulkCopy.DestinationTableName = "dbo.JK_JPK_KR_PlanKont"
@@ -364,10 +364,10 @@ Module JK_JPK_KR_Module
                     ' Konfiguracja SqlBulkCopy
                     Dim optimaBazaString As String = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
                     optimaBazaString = optimaBazaString.Split(";")(0)
-                    Dim connectionString_SQLBlukCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+                    Dim connectionString_SQLBulkCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
                     ' Wykonanie BulkInsert
-                    Using connection As New SqlConnection(connectionString_SQLBlukCopy)
+                    Using connection As New SqlConnection(connectionString_SQLBulkCopy)
 
                         connection.Open()
 
@@ -523,9 +523,9 @@ Module JK_JPK_KR_Module
 
                     Dim optimaBazaString As String = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
                     optimaBazaString = optimaBazaString.Split(";")(0)
-                    Dim connectionString_SQLBlukCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+                    Dim connectionString_SQLBulkCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
-                    Using connection As New SqlConnection(connectionString_SQLBlukCopy)
+                    Using connection As New SqlConnection(connectionString_SQLBulkCopy)
                         connection.Open()
 
                         Using bulkCopy As New SqlBulkCopy(connection)
@@ -579,7 +579,7 @@ Module JK_JPK_KR_Module
         ' hidden.
         Dim optimaBazaString As String = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
         optimaBazaString = optimaBazaString.Split(";")(0)
-        Dim connectionString_SQLBlukCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+        Dim connectionString_SQLBulkCopy As String = "Data Source=" & _Serwer & ";Initial Catalog=" & optimaBazaString & ";" & If(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" + _Serwer_Haslo) & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
         ' Both grids and the split container stay hidden through both parts. Each part catches its
         ' own exceptions, so they are shown again at the end whatever the outcome.
@@ -662,7 +662,7 @@ Module JK_JPK_KR_Module
 
                     ' Wykonaj BulkInsert
 
-                    Using connection As New SqlConnection(connectionString_SQLBlukCopy)
+                    Using connection As New SqlConnection(connectionString_SQLBulkCopy)
 
                         connection.Open()
 
@@ -797,7 +797,7 @@ Module JK_JPK_KR_Module
                     Tabela_ZK_New.EndLoadData()
 
                     ' wykonaj BulkInsert
-                    Using connection As New SqlConnection(connectionString_SQLBlukCopy)
+                    Using connection As New SqlConnection(connectionString_SQLBulkCopy)
 
                         connection.Open()
 
