@@ -106,7 +106,6 @@ Partial Public Class Form1
                 JK_OPT_Sesja = JK_OPT_Login.CreateSession
 
                 JK_JPK_KR = Nothing
-                Dim utf8NoBom = System.Text.Encoding.GetEncoding(65001)
                 Dim FileFilterString As String = "Plik XML|*.xml"
                 Dim InitialFileName As String = "*.xml"
 
@@ -116,7 +115,6 @@ Partial Public Class Form1
                 Me.Refresh()
 
 
-                Dim licznik As Integer = 0
                 ' The dialog's FileName was preset to "*.xml". If it is unchanged, the dialog
                 ' was cancelled and nothing is loaded.
                 If OpenFileDialog1.FileName <> InitialFileName Then
@@ -211,23 +209,23 @@ Partial Public Class Form1
             ' The auto-increment IDs are integers, so they go into the IN list unquoted. They
             ' identify rows in the grid's table. The grid row indices kept alongside are used
             ' only to re-check rows afterwards.
-            Dim zaznaczoneWiero_DataRow() As DataRow = tb.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ZaznaczoneWiersze_List_IDAutoIncrement) & " ) ")
+            Dim zaznaczoneWiersze_DataRow() As DataRow = tb.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ZaznaczoneWiersze_List_IDAutoIncrement) & " ) ")
 
             ' Quotes are doubled because the value is concatenated into a SQL string literal;
             ' the account number below is handled the same way.
-            Dim TNal_Str As String = ComboBox_TypKonta.Text.Replace("'", "''")
-            Dim TNal_BoolWybor As Boolean = CheckBox_TypKonta.Checked
-            For Each tr As DataRow In zaznaczoneWiero_DataRow
+            Dim typKonta_Str As String = ComboBox_TypKonta.Text.Replace("'", "''")
+            Dim typKonta_BoolWybor As Boolean = CheckBox_TypKonta.Checked
+            For Each tr As DataRow In zaznaczoneWiersze_DataRow
                 Dim idKonta_Str As String = tr.Item("ID").ToString
                 Dim numerKonta_Str As String = tr.Item("Numer_Konta").ToString.Replace("'", "''")
                 Dim sqlPole_Str As String = ""
 
-                If TNal_BoolWybor = True Then
+                If typKonta_BoolWybor = True Then
                     ' LIKE with the prefix picks the sub-accounts, and the strict > excludes
                     ' the account's own number. For "201" it updates "201-01" but not "201".
                     ' This statement runs before the account's own update in the same batch.
                     sqlPole_Str &= vbCrLf & "                            UPDATE podkonta
-                                    SET podkonta.Typ_konta =  '" & TNal_Str & "'
+                                    SET podkonta.Typ_konta =  '" & typKonta_Str & "'
                             FROM dbo.JK_JPK_KR_PlanKont podkonta
                             WHERE podkonta.Numer_Konta LIKE '" & numerKonta_Str & "%' AND podkonta.Numer_Konta > '" & numerKonta_Str & "';"
                 End If
@@ -235,11 +233,10 @@ Partial Public Class Form1
                 ' Typ_konta is overwritten whole, unlike Slownik and Rozrachunkowe, where only
                 ' the first line is replaced.
                 sqlPole_Str &= vbCrLf & "                            UPDATE dbo.JK_JPK_KR_PlanKont 
-                                    SET Typ_konta = '" & TNal_Str & "'
+                                    SET Typ_konta = '" & typKonta_Str & "'
                             WHERE ID = " & idKonta_Str & ";"
 
-                Dim sql_Str As String = sqlPole_Str
-                Tabela_WykonajPolecenie(sql_Str, False, 0)
+                Tabela_WykonajPolecenie(sqlPole_Str, False, 0)
             Next
             JKDGV_PlanKont.Odswiez_DGV(True, Nothing, False)
 
@@ -294,18 +291,18 @@ Partial Public Class Form1
                     )
 
             'selektor: tylko wiersz, którego Column_ID_AutoIncrement jest w targetIds
-            Dim zaznaczoneWieroDataRows As New List(Of DataRow)
+            Dim zaznaczoneWierszeDataRows As New List(Of DataRow)
             ' Rows are matched by auto-increment ID against the set, so each selected account
             ' is taken once, in sorted order.
             For Each r As DataRow In tb.Rows
                 Dim idAI As Integer = Convert.ToInt32(r("Column_ID_AutoIncrement"))
                 If targetIds.Contains(idAI) Then
-                    zaznaczoneWieroDataRows.Add(r)
+                    zaznaczoneWierszeDataRows.Add(r)
                 End If
             Next
 
             '1) jedna pętla po tabeli: dla każdego zaznaczonego wiersza zbierz konta podrzędne (ID w bazie)
-            Dim zaznaczoneWiero_DataRow As DataRow() = zaznaczoneWieroDataRows.ToArray()
+            Dim zaznaczoneWiersze_DataRow As DataRow() = zaznaczoneWierszeDataRows.ToArray()
             Dim nazwaSlownika_Str As String = ComboBox_Slownik.Text.Replace("'", "''")
 
             Dim wybranoId_List As New List(Of Integer)
@@ -315,7 +312,7 @@ Partial Public Class Form1
             ' instead of row 0.
             Dim startIndex As Integer = 0
 
-            For Each zaznaczoneWiersz_DataRow As DataRow In zaznaczoneWiero_DataRow
+            For Each zaznaczoneWiersz_DataRow As DataRow In zaznaczoneWiersze_DataRow
                 Dim wybranoID_Int As Integer = Convert.ToInt32(zaznaczoneWiersz_DataRow("ID"))
                 Dim numerKonta_Str As String = zaznaczoneWiersz_DataRow("Numer_Konta").ToString()
 
@@ -427,7 +424,7 @@ Partial Public Class Form1
 
         If ZaznaczoneWiersze_List.Count > 0 Then
             Dim tb As DataTable = DGV_PlanKont.DataSource
-            Dim zaznaczoneWiero_DataRow() As DataRow = tb.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ZaznaczoneWiersze_List_IDAutoIncrement) & " ) ")
+            Dim zaznaczoneWiersze_DataRow() As DataRow = tb.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ZaznaczoneWiersze_List_IDAutoIncrement) & " ) ")
 
             ' When unchecked, an empty first line is written, which clears the flag while
             ' keeping any text after the first CRLF (a value without CRLF is replaced whole).
@@ -435,7 +432,7 @@ Partial Public Class Form1
             ' Sub-accounts are updated only when this box is checked; the selected account
             ' itself always is.
             Dim rozrachunkowe_BoolWybor As Boolean = CheckBox_Rozrachunkowe_Analityki.Checked
-            For Each tr As DataRow In zaznaczoneWiero_DataRow
+            For Each tr As DataRow In zaznaczoneWiersze_DataRow
                 Dim idKonta_Str As String = tr.Item("ID").ToString
                 Dim numerKonta_Str As String = tr.Item("Numer_Konta").ToString.Replace("'", "''")
                 Dim sqlPole_Str As String = ""
@@ -452,8 +449,7 @@ Partial Public Class Form1
                         WHERE ID = " & idKonta_Str & ";"
 
 
-                Dim sql_Str As String = sqlPole_Str
-                Tabela_WykonajPolecenie(sql_Str, False, 0)
+                Tabela_WykonajPolecenie(sqlPole_Str, False, 0)
             Next
 
             JKDGV_PlanKont.Odswiez_DGV(True, Nothing, False)
