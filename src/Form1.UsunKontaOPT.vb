@@ -27,26 +27,26 @@ Partial Public Class Form1
         Dim CDN_Konta As CDNKH.Konta = JK_OPT_Sesja.CreateObject("CDN.Konta")
         My.Application.DoEvents()
         Dim Rekord As CDNKH.Konto
-        Dim Konto500 As String = ""
+        Dim Syntetyka_Pozostawiona As String = ""
         For i As Integer = 0 To Tabela.Rows.Count - 1
             Try
                 Form_Status_Dodaj_Opis("[" & Tabela.Rows(i).Item("Acc_Numer") & "] " & Tabela.Rows(i).Item("Acc_Nazwa"), False, "", False, False)
                 If IsDBNull(Tabela.Rows(i).Item("DeK_DeKId")) And IsDBNull(Tabela.Rows(i).Item("KDN_KDNId")) And IsDBNull(Tabela.Rows(i).Item("BuN_BuNId")) Then
-                    If Konto500.Trim <> "" And Konto500 = Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0) Then
+                    If Syntetyka_Pozostawiona.Trim <> "" And Syntetyka_Pozostawiona = Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0) Then
                         Form_Status_Dodaj_Opis("#PPomijam konto [" & Tabela.Rows(i).Item("Acc_Numer") & "] - konto posiada subkonta.", False, "", False, False)
-                        Konto500 = Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0)
+                        Syntetyka_Pozostawiona = Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0)
                     Else
                         Rekord = CDN_Konta.Item(" Acc_AccID = " & Tabela.Rows(i).Item("Acc_AccID") & " ")
                         CDN_Konta.Delete(" Acc_AccId = " & Rekord.ID & " ")
                         JK_OPT_Sesja.Save()
-                        Konto500 = ""
+                        Syntetyka_Pozostawiona = ""
                     End If
                 Else
                     Form_Status_Dodaj_Opis("#PPomijam konto [" & Tabela.Rows(i).Item("Acc_Numer") & "] - konto posiada zapisy.", False, "", False, False)
                     If IsDBNull(Tabela.Rows(i).Item("Acc_Numer")) Then
-                        Konto500 = ""
+                        Syntetyka_Pozostawiona = ""
                     Else
-                        Konto500 = JK_Null(Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0), "")
+                        Syntetyka_Pozostawiona = JK_Null(Tabela.Rows(i).Item("Acc_Numer").ToString.Split("-"c)(0), "")
                     End If
 
                 End If
