@@ -89,7 +89,7 @@ Partial Public Class Form1
 
                 ' Registry settings decide which column is matched against an account's last
                 ' segment. "kodu kontrahenta" matches Knt_Kod. Any other value matches Knt_Nipe.
-                Dim Slownik_Singiel_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Kontrahenci - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu kontrahenta", "Knt_Kod", "Knt_Nipe")
+                Dim Slownik_Kontrahent_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Kontrahenci - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu kontrahenta", "Knt_Kod", "Knt_Nipe")
                 Dim Slownik_Bank_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Banki - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu (akronimu) banku", "BNa_Akronim", "BNa_Numer")
 
                 Dim Slownik_Pracownik_Query_TMP As String = ""
@@ -109,18 +109,17 @@ Partial Public Class Form1
 
                 Dim Slownik_Urzad_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Urzędy - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu urzędu", "Urz_Kod", "Urz_Akronim")
                 Dim Slownik_SrTrwaly_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Środki Trwałe - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "numeru inwentarzowego", "SrT_NrInwent", "SrT_KodKreskowy")
-                Dim Slownik_Toway_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Toway - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu towaru", "Twr_Kod", "Twr_Ean")
+                Dim Slownik_Towar_Query_TMP As String = IIf(JK_Rejestry.Rejestr_Odczytaj("Toway - pozycja słownika - rozpoznaj wg.", False).ToString.Trim = "kodu towaru", "Twr_Kod", "Twr_Ean")
 
                 ' These values describe the parent of the current account. The second pass fills
                 ' them in. Throughout the first pass NKNT_SlownikTyp_ID stays 0, so every lookup
                 ' branch there runs.
                 Dim NKNT_Slownik_ID As Integer = 0
                 Dim NKNT_SlownikTyp_ID As Integer = 0
-                Dim NKNT_Parewt_Numer As String = ""
-                Dim NKNT_Parewt_ID As Integer = 0
+                Dim NKNT_Parent_ID As Integer = 0
                 ' When this is False, the current row is not saved. Any dictionary step that fails
                 ' or is cancelled sets it.
-                Dim Wdaru_Zapisu_TMP As Boolean = True
+                Dim Czy_Zapisac_TMP As Boolean = True
 
                 oo()
 
@@ -133,9 +132,9 @@ Partial Public Class Form1
                         ' The last segment of the account number is the key used to find or create
                         ' the dictionary item. For example, "202-01-ABC" gives "ABC".
                         Podzial = x("Numer_konta").ToString.Split("-")
-                        Wdaru_Zapisu_TMP = True
+                        Czy_Zapisac_TMP = True
 
-                        If IIf(x("Slownik").ToString.Trim <> "", 1, 0) = 1 Then
+                        If x("Slownik").ToString.Trim <> "" Then
                             ' Only the first non-empty line of the Slownik text picks the
                             ' dictionary. The match is exact, so these texts must equal the grid
                             ' values character for character.
@@ -144,31 +143,31 @@ Partial Public Class Form1
                                     If NKNT_SlownikTyp_ID = 0 Then
                                         ' Single quotes are doubled so the segment stays one SQL
                                         ' literal. For example, A'B becomes A''B.
-                                        DT_Singiel_TMP = Tabela_Select("Knt_KntID", "cdn.Kontrahenci", Slownik_Singiel_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
+                                        DT_Singiel_TMP = Tabela_Select("Knt_KntID", "cdn.Kontrahenci", Slownik_Kontrahent_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
                                         If DT_Singiel_TMP.Rows.Count = 0 Then
                                             'TU trzeba zapisz nowy slownik TYPU kontrahenci
-                                            Form_Status_Dodaj_Opis("#P     Zakładam nowego kontrahenta: [" & Slownik_Singiel_Query_TMP & "] " & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
+                                            Form_Status_Dodaj_Opis("#P     Zakładam nowego kontrahenta: [" & Slownik_Kontrahent_Query_TMP & "] " & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
                                             ' The status bar shows only the name's first line. The
                                             ' full name goes to the log.
-                                            TSL_Status.Text = "Zakładam nowego kontrahenta: [" & Slownik_Singiel_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim.Split(Chr(13))(0) & " ..."
+                                            TSL_Status.Text = "Zakładam nowego kontrahenta: [" & Slownik_Kontrahent_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim.Split(Chr(13))(0) & " ..."
                                             Application.DoEvents()
                                             Try
                                                 Dim Singiel_TMP As String = Podzial(Podzial.Length - 1)
-                                                Dim Kont As CDNHeal.Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci")
-                                                Dim Kontrach As CDNHeal.Kontrahent = Kont.AddNew
-                                                Kontrach.Akronim = Singiel_TMP
+                                                Dim Kontrahenci_OPT As CDNHeal.Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci")
+                                                Dim Kontrahent_OPT As CDNHeal.Kontrahent = Kontrahenci_OPT.AddNew
+                                                Kontrahent_OPT.Akronim = Singiel_TMP
                                                 ' The name is cut into three 50-character parts, at
                                                 ' positions 1–50, 51–100 and 101–150. Mid returns ""
                                                 ' once the start is past the end, so short names
                                                 ' leave Nazwa2 and Nazwa3 empty. Anything beyond 150
                                                 ' characters is dropped.
-                                                Kontrach.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
-                                                Kontrach.Nazwa2 = Mid(x("Nazwa_Konta").ToString.Trim, 51, 50)
-                                                Kontrach.Nazwa3 = Mid(x("Nazwa_Konta").ToString.Trim, 101, 50)
+                                                Kontrahent_OPT.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
+                                                Kontrahent_OPT.Nazwa2 = Mid(x("Nazwa_Konta").ToString.Trim, 51, 50)
+                                                Kontrahent_OPT.Nazwa3 = Mid(x("Nazwa_Konta").ToString.Trim, 101, 50)
                                                 oo()
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego kontrahenta: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
                                         End If
                                     End If
@@ -206,11 +205,11 @@ Partial Public Class Form1
                                                         ' If the dialog is cancelled, no bank is created and
                                                         ' this account row is not saved.
                                                         Form_Status_Dodaj_Opis("#PNie podano danych banku, pomijam zapis konta: " & x("Nazwa_Konta").ToString.Trim, False, "", False, False)
-                                                        Wdaru_Zapisu_TMP = False
+                                                        Czy_Zapisac_TMP = False
                                                     End If
                                                 Else
                                                     ' An 8-digit segment is the bank's number itself.
-                                                    Dim Bank_OPT As OP_KASBOLib.Bank = CType(JK_OPT_Sesja.CreateObject("CDN.Banki"), OP_KASBOLib.Banki).AddNew
+                                                    Dim Bank_OPT As OP_KASBOLib.Bank = JK_OPT_Sesja.CreateObject("CDN.Banki").AddNew
                                                     Bank_OPT.Akronim = Singiel_TMP
                                                     Bank_OPT.Numer = Singiel_TMP
                                                     Bank_OPT.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
@@ -219,7 +218,7 @@ Partial Public Class Form1
                                                 End If
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego banku: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
                                         End If
                                     End If
@@ -235,7 +234,7 @@ Partial Public Class Form1
                                                 Dim hist As CDNPrac.HistoriaClass = histTMP.AddNew
 
 
-                                                Dim NazwaKontaTaBlicaString() As String = x("Nazwa_Konta").ToString.Trim.Split(" ")
+                                                Dim NazwaKonta_Tablica() As String = x("Nazwa_Konta").ToString.Trim.Split(" ")
                                                 ' Kod is cut to its first 20 characters.
                                                 hist.Kod = Mid(Podzial(Podzial.Length - 1), 1, 20)
 
@@ -247,32 +246,32 @@ Partial Public Class Form1
                                                 ' X and Imie1 Y. Words after the second are not
                                                 ' used.
                                                 If Slownik_Pracownik_Query_TMP = "PRI_Nazwisko + ' ' + PRI_Imie1" Then
-                                                    hist.Nazwisko = NazwaKontaTaBlicaString(0)
-                                                    If NazwaKontaTaBlicaString.Length > 1 Then
-                                                        hist.Imie1 = NazwaKontaTaBlicaString(1)
+                                                    hist.Nazwisko = NazwaKonta_Tablica(0)
+                                                    If NazwaKonta_Tablica.Length > 1 Then
+                                                        hist.Imie1 = NazwaKonta_Tablica(1)
                                                     Else
-                                                        hist.Imie1 = NazwaKontaTaBlicaString(0)
+                                                        hist.Imie1 = NazwaKonta_Tablica(0)
                                                     End If
                                                 ElseIf Slownik_Pracownik_Query_TMP = "PRI_Imie1 + ' ' + PRI_Nazwisko" Then
-                                                    hist.Imie1 = NazwaKontaTaBlicaString(0)
-                                                    If NazwaKontaTaBlicaString.Length > 1 Then
-                                                        hist.Nazwisko = NazwaKontaTaBlicaString(1)
+                                                    hist.Imie1 = NazwaKonta_Tablica(0)
+                                                    If NazwaKonta_Tablica.Length > 1 Then
+                                                        hist.Nazwisko = NazwaKonta_Tablica(1)
                                                     Else
-                                                        hist.Nazwisko = NazwaKontaTaBlicaString(0)
+                                                        hist.Nazwisko = NazwaKonta_Tablica(0)
                                                     End If
                                                 ElseIf Slownik_Pracownik_Query_TMP = "PRI_Pesel" Then
-                                                    hist.Nazwisko = NazwaKontaTaBlicaString(0)
-                                                    If NazwaKontaTaBlicaString.Length > 1 Then
-                                                        hist.Imie1 = NazwaKontaTaBlicaString(1)
+                                                    hist.Nazwisko = NazwaKonta_Tablica(0)
+                                                    If NazwaKonta_Tablica.Length > 1 Then
+                                                        hist.Imie1 = NazwaKonta_Tablica(1)
                                                     Else
-                                                        hist.Imie1 = NazwaKontaTaBlicaString(0)
+                                                        hist.Imie1 = NazwaKonta_Tablica(0)
                                                     End If
                                                     hist.Pesel = Podzial(Podzial.Length - 1)
                                                 End If
 
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego pracownika: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
 
                                             oo()
@@ -296,7 +295,7 @@ Partial Public Class Form1
 
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego banku: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
 
                                         End If
@@ -320,17 +319,17 @@ Partial Public Class Form1
 
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego Środka Trwałego: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
 
                                         End If
                                     End If
                                 Case "Toway - pozycja słownika"
                                     If NKNT_SlownikTyp_ID = 0 Then
-                                        DT_Singiel_TMP = Tabela_Select("Twr_TwrID", "cdn.Towary", Slownik_Toway_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
+                                        DT_Singiel_TMP = Tabela_Select("Twr_TwrID", "cdn.Towary", Slownik_Towar_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
                                         If DT_Singiel_TMP.Rows.Count = 0 Then
-                                            Form_Status_Dodaj_Opis("#P     Zakładam nowy towar: [" & Slownik_Toway_Query_TMP & "] " & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
-                                            TSL_Status.Text = "Zakładam nowy towar: [" & Slownik_Toway_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim & " ..."
+                                            Form_Status_Dodaj_Opis("#P     Zakładam nowy towar: [" & Slownik_Towar_Query_TMP & "] " & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
+                                            TSL_Status.Text = "Zakładam nowy towar: [" & Slownik_Towar_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim & " ..."
                                             Try
                                                 Dim Singiel_TMP As String = Podzial(Podzial.Length - 1)
                                                 Dim Towary_OPT As CDNTwrb1.Towary = JK_OPT_Sesja.CreateObject("CDN.Towary")
@@ -347,7 +346,7 @@ Partial Public Class Form1
 
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego towaru: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
 
                                         End If
@@ -358,7 +357,7 @@ Partial Public Class Form1
 
                         Try
                             ' One Save per row commits everything added to this row's session.
-                            If Wdaru_Zapisu_TMP Then JK_OPT_Sesja.Save()
+                            If Czy_Zapisac_TMP Then JK_OPT_Sesja.Save()
                         Catch ex_TMP As Exception
                             Form_Status_Dodaj_Opis("#CBłąd zapisu konta! " & ex_TMP.Message, False, "", False, False)
                         End Try
@@ -405,12 +404,12 @@ Partial Public Class Form1
                                 ' The parent number is the full number minus the last segment and
                                 ' its dash. For example, "201-01-05" has length 9 and segment
                                 ' length 2, so Mid(…, 1, 6) gives "201-01".
-                                Dim NKNT_Parewt_Numer_tmp As String = Mid(x("Numer_konta"), 1, x("Numer_konta").ToString.Length - Podzial(Podzial.Length - 1).Length - 1)
+                                Dim NKNT_Parent_Numer As String = Mid(x("Numer_konta"), 1, x("Numer_konta").ToString.Length - Podzial(Podzial.Length - 1).Length - 1)
                                 ' The parent is looked up in the same period by exact number. A
                                 ' failed lookup is logged, the row gets no parent, and it still
                                 ' goes on to be added.
-                                NKNT_OPT = Konta_OPT.Item(" Acc_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue & " and  Acc_Numer = '" & NKNT_Parewt_Numer_tmp.Replace("'", "''") & "'")
-                                NKNT_Parewt_ID = NKNT_OPT.ID
+                                NKNT_OPT = Konta_OPT.Item(" Acc_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue & " and  Acc_Numer = '" & NKNT_Parent_Numer.Replace("'", "''") & "'")
+                                NKNT_Parent_ID = NKNT_OPT.ID
                                 ' The parent's dictionary settings are kept. A child of a
                                 ' single-item account then reuses the parent's item ID instead of
                                 ' matching its own segment.
@@ -419,14 +418,14 @@ Partial Public Class Form1
                             Catch ex_TMP As Exception
                                 Form_Status_Dodaj_Opis("#CBłąd: " & ex_TMP.Message, False, "", False, False)
                                 ' Nothing of the previous row's parent is kept.
-                                NKNT_Parewt_ID = 0 : NKNT_Slownik_ID = 0 : NKNT_SlownikTyp_ID = 0
+                                NKNT_Parent_ID = 0 : NKNT_Slownik_ID = 0 : NKNT_SlownikTyp_ID = 0
                             End Try
 
                         Else
                             NKNT_SlownikTyp_ID = 0
                         End If
 
-                        Wdaru_Zapisu_TMP = True
+                        Czy_Zapisac_TMP = True
 
                         ' Only the first line of a multi-line name is used as the account name.
                         Dim Nazwa_Konta_Singiel As String = JK_Split(x("Nazwa_Konta").ToString, vbNewLine, StringSplitOptions.None)(0)
@@ -448,14 +447,14 @@ Partial Public Class Form1
                         End If
 
                         ' ParId is set only for sub-accounts. Top-level accounts have no parent.
-                        If Podzial.Length > 1 Then Konto_OPT.ParId = NKNT_Parewt_ID
+                        If Podzial.Length > 1 Then Konto_OPT.ParId = NKNT_Parent_ID
                         Konto_OPT.Rozrachunkowe = IIf(x("Rozrachunkowe").ToString.Trim = "Tak", 1, 0)
 
 
                         ' A whole-dictionary choice sets Slownik to the dictionary code. A
                         ' single-item choice sets Slownik to 0, puts the same code in SlownikTyp,
                         ' and points SlownikId at one item.
-                        If IIf(x("Slownik").ToString.Trim <> "", 1, 0) = 1 Then
+                        If x("Slownik").ToString.Trim <> "" Then
                             Select Case JK_Split(x("Slownik").ToString.Trim, vbNewLine, StringSplitOptions.RemoveEmptyEntries)(0)
                                 Case ""
                                 Case "Kontrahenci"
@@ -467,31 +466,30 @@ Partial Public Class Form1
                                     Konto_OPT.Slownik = 0
                                     Konto_OPT.SlownikTyp = 1
                                     If NKNT_SlownikTyp_ID = 0 Then
-                                        DT_Singiel_TMP = Tabela_Select("Knt_KntID", "cdn.Kontrahenci", Slownik_Singiel_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
+                                        DT_Singiel_TMP = Tabela_Select("Knt_KntID", "cdn.Kontrahenci", Slownik_Kontrahent_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
                                         If DT_Singiel_TMP.Rows.Count > 0 Then
                                             Konto_OPT.SlownikId = DT_Singiel_TMP.Rows(0)("Knt_KntID")
                                         Else
                                             'TU trzeba zapisz nowy slownik TYPU kontrahenci
-                                            Form_Status_Dodaj_Opis("#P     Zakładam nowego kontrahenta: [" & Slownik_Singiel_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
-                                            TSL_Status.Text = "Zakładam nowego kontrahenta: [" & Slownik_Singiel_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim.Split(Chr(13))(0) & " ..."
+                                            Form_Status_Dodaj_Opis("#P     Zakładam nowego kontrahenta: [" & Slownik_Kontrahent_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim & " ...", False, "", False, False)
+                                            TSL_Status.Text = "Zakładam nowego kontrahenta: [" & Slownik_Kontrahent_Query_TMP & "] " & vbNewLine & x("Nazwa_Konta").ToString.Trim.Split(Chr(13))(0) & " ..."
                                             Application.DoEvents()
                                             Try
                                                 Dim Singiel_TMP As String = Podzial(Podzial.Length - 1)
-                                                Dim Kont As CDNHeal.Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci")
-                                                Dim Kontrach As CDNHeal.Kontrahent = Kont.AddNew
-                                                Kontrach.Akronim = Singiel_TMP
-                                                Kontrach.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
-                                                Kontrach.Nazwa2 = Mid(x("Nazwa_Konta").ToString.Trim, 51, 50)
-                                                Kontrach.Nazwa3 = Mid(x("Nazwa_Konta").ToString.Trim, 101, 50)
-                                                ' The contractor is saved first so that Kontrach.ID
+                                                Dim Kontrahenci_OPT As CDNHeal.Kontrahenci = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci")
+                                                Dim Kontrahent_OPT As CDNHeal.Kontrahent = Kontrahenci_OPT.AddNew
+                                                Kontrahent_OPT.Akronim = Singiel_TMP
+                                                Kontrahent_OPT.Nazwa1 = Mid(x("Nazwa_Konta").ToString.Trim, 1, 50)
+                                                Kontrahent_OPT.Nazwa2 = Mid(x("Nazwa_Konta").ToString.Trim, 51, 50)
+                                                Kontrahent_OPT.Nazwa3 = Mid(x("Nazwa_Konta").ToString.Trim, 101, 50)
+                                                ' The contractor is saved first so that Kontrahent_OPT.ID
                                                 ' has a value before the account refers to it.
                                                 JK_OPT_Sesja.Save()
-                                                Dim KontrachID_TMP As Integer = Kontrach.ID
-                                                Konto_OPT.SlownikId = Kontrach.ID
+                                                Konto_OPT.SlownikId = Kontrahent_OPT.ID
                                                 oo()
                                             Catch ex_TMP As Exception
                                                 Form_Status_Dodaj_Opis("#CBłąd zakładania nowego kontrahenta: " & ex_TMP.Message, False, "", False, False)
-                                                Wdaru_Zapisu_TMP = False
+                                                Czy_Zapisac_TMP = False
                                             End Try
                                             oo()
                                         End If
@@ -570,7 +568,7 @@ Partial Public Class Form1
                                     Konto_OPT.Slownik = 0
                                     Konto_OPT.SlownikTyp = 7
                                     If NKNT_SlownikTyp_ID = 0 Then
-                                        DT_Singiel_TMP = Tabela_Select("Twr_TwrID", "cdn.Towary", Slownik_Toway_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
+                                        DT_Singiel_TMP = Tabela_Select("Twr_TwrID", "cdn.Towary", Slownik_Towar_Query_TMP & " = '" & Podzial(Podzial.Length - 1).Replace("'", "''") & "' ", "", False, 0)
                                         If DT_Singiel_TMP.Rows.Count > 0 Then
                                             Konto_OPT.SlownikId = DT_Singiel_TMP.Rows(0)("Twr_TwrID")
                                         Else
@@ -616,7 +614,7 @@ Partial Public Class Form1
                             ' If a dictionary step failed for this row, the account is not saved
                             ' and stays missing. A later child row will then fail to find it as
                             ' its parent.
-                            If Wdaru_Zapisu_TMP Then JK_OPT_Sesja.Save()
+                            If Czy_Zapisac_TMP Then JK_OPT_Sesja.Save()
                         Catch ex_TMP As Exception
                             Form_Status_Dodaj_Opis("#CBłąd zapisu konta! " & ex_TMP.Message, False, "", False, False)
                         End Try
