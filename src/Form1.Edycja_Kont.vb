@@ -118,8 +118,6 @@ Partial Public Class Form1
 
         If (Form3.ShowDialog() = DialogResult.OK) Then
 
-            Dim _Dzwonek_Byte(pImageByteArray_Dzwonek.Length - 1) As Byte
-            _Dzwonek_Byte = pImageByteArray_Dzwonek
 
             Dim stSQL_Insert As String = "INSERT INTO dbo.JK_JPK_KR_PlanKont ( " &
                            " Lp," &
@@ -189,8 +187,8 @@ Partial Public Class Form1
         Form3.JK_TextBox_NazwaKonta.Text = DGV_PlanKont.Rows(DGV_PlanKont.SelectedCells(0).RowIndex).Cells("Nazwa_Konta").Value.ToString.Trim()
         Form3.ComboBox_TypKonta.Text = DGV_PlanKont.Rows(DGV_PlanKont.SelectedCells(0).RowIndex).Cells("Typ_konta").Value.ToString.Trim()
         Form3.ComboBox_Slownik.Text = DGV_PlanKont.Rows(DGV_PlanKont.SelectedCells(0).RowIndex).Cells("Slownik").Value.ToString.Trim()
-        ' "Tak" is the stored value for a settlement account and is written back the same way at
-        ' 207.
+        ' "Tak" is the stored value for a settlement account and is written back the same way by
+        ' the INSERT below.
         Form3.CheckBox_Rozrachunkowe.Checked = (DGV_PlanKont.Rows(DGV_PlanKont.SelectedCells(0).RowIndex).Cells("Rozrachunkowe").Value.ToString.Trim() = "Tak")
 
         If (DGV_PlanKont.SelectedCells.Count > 0) Then
@@ -206,8 +204,6 @@ Partial Public Class Form1
 
         If (Form3.ShowDialog() = DialogResult.OK) Then
 
-            Dim _Dzwonek_Byte(pImageByteArray_Dzwonek.Length - 1) As Byte
-            _Dzwonek_Byte = pImageByteArray_Dzwonek
 
             Dim stSQL_Insert As String = "INSERT INTO dbo.JK_JPK_KR_PlanKont ( " &
                            " Lp," &
@@ -292,7 +288,7 @@ Partial Public Class Form1
         Dim drKonto As DataRow
         Dim stKluczKonta As String
         For Each drKonto In dtKonta.Rows
-            ' Chart numbers are trimmed and upper-cased so the lookup at 298 ignores case. When a
+            ' Chart numbers are trimmed and upper-cased so the lookup below ignores case. When a
             ' number appears twice, the first row is kept and later duplicates are skipped.
             stKluczKonta = drKonto("Acc_Numer")?.ToString()?.Trim()?.ToUpper()
             If stKluczKonta IsNot Nothing AndAlso Not slKonta.ContainsKey(stKluczKonta) Then slKonta.Add(stKluczKonta, drKonto)
@@ -329,12 +325,10 @@ Partial Public Class Form1
                         drNowy = dtPlanKont.NewRow()
                         drNowy("Numer_Konta") = stKonto
                         dtPlanKont.Rows.Add(drNowy)
-                        ' AcceptChanges commits the new row so that the next Select at 277 sees it
+                        ' AcceptChanges commits the new row so that the next Select above sees it
                         ' as an existing account.
                         dtPlanKont.AcceptChanges()
 
-                        Dim _Dzwonek_Byte(pImageByteArray_Dzwonek.Length - 1) As Byte
-                        _Dzwonek_Byte = pImageByteArray_Dzwonek
 
                         Dim stNazwaKonta As String = "konto wygenerowane w JK_Import_JPK_KR"
                         Dim stSQL_Insert As String
