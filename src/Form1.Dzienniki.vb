@@ -23,7 +23,7 @@ Partial Public Class Form1
 
             ' After trimming and upper-casing, any value other than RODZAJDOWODU sends the header
             ' update to OpisDziennika.
-            Dim Rejestr_RodzDokument_ReadWrite As String = JK_Rejestry.Rejestr_Odczytaj("Odczytuj dzinniki z pola", False).ToString.Trim.ToUpper
+            Dim Pole_Dziennikow As String = JK_Rejestry.Rejestr_Odczytaj("Odczytuj dzinniki z pola", False).ToString.Trim.ToUpper
 
             For Each WZ As DataRow In SelectRows
                 ' Part 0 is the imported symbol and part 1, where there is one, the symbol the
@@ -31,7 +31,7 @@ Partial Public Class Form1
                 Dim ParsSymbol() As String = JK_Split(WZ("Symbol_dziennika").ToString, vbCrLf, StringSplitOptions.None)
                 Dim Symbol_Naglowkow As String = ParsSymbol(If(ParsSymbol.Length > 1, 1, 0))
 
-                If Rejestr_RodzDokument_ReadWrite = "RODZAJDOWODU" Then
+                If Pole_Dziennikow = "RODZAJDOWODU" Then
                     ' Single quotes are doubled because both values are pasted into the SQL text
                     ' as literals.
                     Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_ZK_Nag set RODZAJDOWODU = '" & TextBox_Dzienniki_SymbolDziennika.Text.Replace("'", "''") & "' where RODZAJDOWODU = '" & Symbol_Naglowkow.Replace("'", "''") & "' ", False, 0)
@@ -80,10 +80,10 @@ Partial Public Class Form1
             Dim SelectRows() As DataRow = DTB.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ListaID) & " ) ")
 
             For Each WZ As DataRow In SelectRows
-                Dim ParsNAzwa() As String = JK_Split(WZ("Nazwa_dziennika").ToString, vbCrLf, StringSplitOptions.None)
+                Dim ParsNazwa() As String = JK_Split(WZ("Nazwa_dziennika").ToString, vbCrLf, StringSplitOptions.None)
                 ' As with symbols, part 0 keeps the imported name and the typed name goes after
                 ' vbCrLf.
-                Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_Dzienniki set Nazwa_dziennika = '" & ParsNAzwa(0).Replace("'", "''") & vbCrLf & TextBox_Dzienniki_NazwaDziennika.Text.Replace("'", "''") & "' where ID = " & WZ("ID"), False, 0)
+                Tabela_WykonajPolecenie("update dbo.JK_JPK_KR_Dzienniki set Nazwa_dziennika = '" & ParsNazwa(0).Replace("'", "''") & vbCrLf & TextBox_Dzienniki_NazwaDziennika.Text.Replace("'", "''") & "' where ID = " & WZ("ID"), False, 0)
             Next
 
             JKDGV_Dzienniki.Odswiez_DGV(True, Nothing, False)
@@ -119,7 +119,7 @@ Partial Public Class Form1
                 Dim DTB As DataTable = DGV_Dzienniki.DataSource
                 Dim SelectRows() As DataRow = DTB.Select(" Column_ID_AutoIncrement in ( " & String.Join(",", ListaID) & " ) ")
 
-                Dim Dziennik As CDNDave.Dzienniki = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
+                Dim Dzienniki_OPT As CDNDave.Dzienniki = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
 
                 For Each WZ As DataRow In SelectRows
                     ' przepisywanie do Optimy
@@ -135,18 +135,18 @@ Partial Public Class Form1
                     Dim ParsNazwa() As String = JK_Split(WZ("Nazwa_dziennika").ToString, vbCrLf, StringSplitOptions.None)
                     Dim Nazwa As String = Mid(ParsNazwa(If(ParsNazwa.Length > 1, 1, 0)).ToString.Trim.ToUpper, 1, 50)
 
-                    Dim TmpDziennik As CDNDave.Dziennik
+                    Dim Dziennik_OPT As CDNDave.Dziennik
 
                     Try
                         ' When no journal with this symbol exists in the selected period, the
                         ' lookup throws and the Catch branch creates one.
-                        TmpDziennik = Dziennik(" Dzi_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue &
+                        Dziennik_OPT = Dzienniki_OPT(" Dzi_OObId = " & ComboBox_OkresObrachunkowy.SelectedValue &
                                                " and Dzi_Symbol = '" & Symbol.Replace("'", "''") & "' ")
 
                         ' An existing journal takes the name when it differs.
-                        If TmpDziennik.Nazwa.Trim.ToUpper <> Nazwa Then
+                        If Dziennik_OPT.Nazwa.Trim.ToUpper <> Nazwa Then
 
-                            TmpDziennik.Nazwa = Nazwa
+                            Dziennik_OPT.Nazwa = Nazwa
 
                             JK_OPT_Sesja.Save()
                             ZapiszIkone("dbo.JK_JPK_KR_Dzienniki",
@@ -155,29 +155,29 @@ Partial Public Class Form1
                             ' row does not run on the session just saved.
                             JK_OPT_Sesja = JK_OPT_Login.CreateSession
                             ' wczytuje session jeżeli nie dodało zmiany
-                            Dziennik = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
+                            Dzienniki_OPT = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
                         End If
                     Catch ex As Exception
                         Try
                             ' The new journal is added in a session of its own rather than the one
                             ' whose lookup just failed.
                             Dim TmpSesja As Object = JK_OPT_Login.CreateSession
-                            Dziennik = TmpSesja.CreateObject("CDN.Dzienniki")
+                            Dzienniki_OPT = TmpSesja.CreateObject("CDN.Dzienniki")
 
-                            Dim TmpRodzDok As CDNDave.Dziennik
+                            Dim NowyDziennik_OPT As CDNDave.Dziennik
 
-                            TmpRodzDok = Dziennik.AddNew
+                            NowyDziennik_OPT = Dzienniki_OPT.AddNew
 
-                            TmpRodzDok.OObId = ComboBox_OkresObrachunkowy.SelectedValue
-                            TmpRodzDok.Symbol = Symbol
-                            TmpRodzDok.Nazwa = Nazwa
+                            NowyDziennik_OPT.OObId = ComboBox_OkresObrachunkowy.SelectedValue
+                            NowyDziennik_OPT.Symbol = Symbol
+                            NowyDziennik_OPT.Nazwa = Nazwa
 
                             TmpSesja.Save()
                             ZapiszIkone("dbo.JK_JPK_KR_Dzienniki",
                                         CInt(WZ("ID")))
                             JK_OPT_Sesja = JK_OPT_Login.CreateSession
                             ' wczytuje session jeżeli nie dodało zmiany
-                            Dziennik = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
+                            Dzienniki_OPT = JK_OPT_Sesja.CreateObject("CDN.Dzienniki")
                         Catch ex2 As Exception
                             oo()
                         End Try
@@ -187,10 +187,10 @@ Partial Public Class Form1
                 ' The period value is pasted into the filter, so the picker is reloaded only for a
                 ' numeric period and cleared otherwise.
                 If ComboBox_OkresObrachunkowy.Items.Count > 0 AndAlso IsNumeric(ComboBox_OkresObrachunkowy.SelectedValue) Then
-                    Dim DaneK_1 As DataTable = Tabela_Select("Dzi_Symbol, Dzi_DziId", "CDN.Dzienniki", "Dzi_OObId=" & ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
+                    Dim tabelaDziennikow As DataTable = Tabela_Select("Dzi_Symbol, Dzi_DziId", "CDN.Dzienniki", "Dzi_OObId=" & ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
                     ComboBox_OiS_Dziennik.DisplayMember = "Dzi_Symbol"
                     ComboBox_OiS_Dziennik.ValueMember = "Dzi_DziId"
-                    ComboBox_OiS_Dziennik.DataSource = DaneK_1
+                    ComboBox_OiS_Dziennik.DataSource = tabelaDziennikow
                 Else
                     ComboBox_OiS_Dziennik.DataSource = Nothing
                 End If
@@ -223,7 +223,7 @@ Partial Public Class Form1
         Dzienniki_Zapisz()
     End Sub
 
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_OiS_Generowanie_Dok.CheckedChanged
+    Private Sub CheckBox_OiS_Generowanie_Dok_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_OiS_Generowanie_Dok.CheckedChanged
         ' The generation options can only be used while the check box is ticked.
         GroupBox_OiS_Generowanie.Enabled = CheckBox_OiS_Generowanie_Dok.Checked
     End Sub
