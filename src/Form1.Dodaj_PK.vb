@@ -64,8 +64,8 @@ Partial Public Class Form1
 
             Dim Dodaj_Element As DekretElement
 
-            Dim zmnaij_licznk_sesji = 0
-            Dim oElementyDeketu As CDNBase.ICollection = oDK.Elementy
+            Dim licznik_Redukcji_Pamieci = 0
+            Dim oElementyDekretu As CDNBase.ICollection = oDK.Elementy
 
             Dim _Dt_konta = Tabela_Select("*", "dbo.JK_JPK_KR_OiS", "", "", False)
             For Each W As DataRow In _Dt_konta.Rows
@@ -101,7 +101,7 @@ Partial Public Class Form1
 
                     'Jeśli kwota WN jest inna niż 0, to dodajemy zapis na stronę WN
                     If Obroty_WN <> 0 Then
-                        Dodaj_Element = oElementyDeketu.AddNew
+                        Dodaj_Element = oElementyDekretu.AddNew
                         If W.Table.Columns.Contains("Waluta") Then
                             ' The Waluta column is optional. An empty currency or PLN is posted as
                             ' a plain amount.
@@ -114,7 +114,7 @@ Partial Public Class Form1
                                 ElseIf RodzajKursu = 1 Then 'średni NBP
                                     Dim TypKursu = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
                                     Dodaj_Element.TypKursuWaluty = TypKursu
-                                    Dodaj_Element.KursL = CDbl(Dodaj_Element.KwotaWal / Dodaj_Element.Kwota)
+                                    Dodaj_Element.KursL = Dodaj_Element.KwotaWal / Dodaj_Element.Kwota
                                 ElseIf RodzajKursu = 0 Then 'stały
                                 End If
                                 Dodaj_Element.KontoWn = _Konto
@@ -137,7 +137,7 @@ Partial Public Class Form1
 
                     'Dodoj zapis księgowy do strony MA
                     If Obroty_MA <> 0 Then
-                        Dodaj_Element = oElementyDeketu.AddNew
+                        Dodaj_Element = oElementyDekretu.AddNew
                         If W.Table.Columns.Contains("Waluta") Then
                             If W("Waluta").ToString.Trim <> "" And W("Waluta").ToString.Trim.ToUpper <> "PLN" Then 'kwoty walutowe
                                 If RodzajKursu = -1 Then 'bieżący
@@ -146,7 +146,7 @@ Partial Public Class Form1
                                 ElseIf RodzajKursu = 1 Then 'średni NBP
                                     Dim TypKursu = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
                                     Dodaj_Element.TypKursuWaluty = TypKursu
-                                    Dodaj_Element.KursL = CDbl(Dodaj_Element.KwotaWal / Dodaj_Element.Kwota)
+                                    Dodaj_Element.KursL = Dodaj_Element.KwotaWal / Dodaj_Element.Kwota
                                 ElseIf RodzajKursu = 0 Then 'stały
                                 End If
                                 Dodaj_Element.KontoMa = _Konto
@@ -168,18 +168,18 @@ Partial Public Class Form1
 
                     oo()
 
-                    zmnaij_licznk_sesji += 1
+                    licznik_Redukcji_Pamieci += 1
 
                     ' Every 100 posted accounts, memory is reduced and window messages are
                     ' processed. A failure here is only logged, and the import continues.
-                    If zmnaij_licznk_sesji > 100 Then
+                    If licznik_Redukcji_Pamieci > 100 Then
                         Try
                             JK_Reduktor_Pamieci.JK_Redukuj_Pamiec()
                         Catch ex As Exception
                             LOG_Zapisz_do_LOGu("Błąd! (Dodaj_PK - Redukuj_Pamie) => " & ex.Message)
                         End Try
                         System.Windows.Forms.Application.DoEvents()
-                        zmnaij_licznk_sesji = 0
+                        licznik_Redukcji_Pamieci = 0
                     End If
 
                 End If
@@ -222,13 +222,13 @@ Partial Public Class Form1
                         ' difference. For example, WN 1000.00 and MA 1000.03 give a 0.03 WN line
                         ' on the technical account.
                         If Kwota_WN_Dodawana < Kwota_MA_Dodawana Then
-                            Dim Dodaj_Element_G As DekretElement = oElementyDeketu.AddNew
+                            Dim Dodaj_Element_G As DekretElement = oElementyDekretu.AddNew
                             Dodaj_Element_G.KontoWn = Konto_Techniczne
                             Dodaj_Element_G.Kwota = Kwota_MA_Dodawana - Kwota_WN_Dodawana
                             ' After this line both totals are equal, so the final check passes.
                             Kwota_WN_Dodawana += Kwota_MA_Dodawana - Kwota_WN_Dodawana
                         Else
-                            Dim Dodaj_Element_G As DekretElement = oElementyDeketu.AddNew
+                            Dim Dodaj_Element_G As DekretElement = oElementyDekretu.AddNew
                             Dodaj_Element_G.KontoMa = Konto_Techniczne
                             Dodaj_Element_G.Kwota = (Kwota_WN_Dodawana - Kwota_MA_Dodawana)
                             Kwota_MA_Dodawana += Kwota_WN_Dodawana - Kwota_MA_Dodawana
@@ -240,13 +240,13 @@ Partial Public Class Form1
                     Dim Konto_Techniczne As Konto = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & __OOBid & " and Acc_Numer = '" & Konto_Techniczne_Groszowki.Replace("'", "''") & "'")
 
                     If Kwota_WN_Dodawana < Kwota_MA_Dodawana Then
-                        Dim Dodaj_Element_G As DekretElement = oElementyDeketu.AddNew
+                        Dim Dodaj_Element_G As DekretElement = oElementyDekretu.AddNew
                         Dodaj_Element_G.KontoWn = Konto_Techniczne
                         Dodaj_Element_G.Kwota = Kwota_MA_Dodawana - Kwota_WN_Dodawana
                         Kwota_WN_Dodawana += Kwota_MA_Dodawana - Kwota_WN_Dodawana
                     Else
 
-                        Dim Dodaj_Element_G As DekretElement = oElementyDeketu.AddNew
+                        Dim Dodaj_Element_G As DekretElement = oElementyDekretu.AddNew
                         Dodaj_Element_G.KontoMa = Konto_Techniczne
                         Dodaj_Element_G.Kwota = (Kwota_WN_Dodawana - Kwota_MA_Dodawana)
                         Kwota_MA_Dodawana += Kwota_WN_Dodawana - Kwota_MA_Dodawana
