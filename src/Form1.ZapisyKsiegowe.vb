@@ -33,7 +33,7 @@ Partial Public Class Form1
         JK_CDN_Logowanie_OPT_Czy_Zalogowano = False
         If JK_CDN_Logowanie_OPT("KB;KH", TSCB_Wielofirmowosc, New ApplicationClass, JK_OPT_Login, False, Nothing, False) Then
             JK_OPT_Sesja = JK_OPT_Login.CreateSession
-            Dim ID_Operacji As Integer = ComboBox_OkresObrachunkowy.SelectedValue
+            Dim ID_Okresu As Integer = ComboBox_OkresObrachunkowy.SelectedValue
             Dim Konto_Techniczne As String = Rejestr_Odczytaj("Konto dla zapisu technicznego").ToString.Trim.ToUpper
             Dim konto_T As Object
             Try
@@ -41,7 +41,7 @@ Partial Public Class Form1
                 ' lookup aborts before any document is created.
                 If Konto_Techniczne <> "Zawsze pytaj".ToUpper Then
                     ' Quotes are doubled so the account number cannot break the filter string.
-                    konto_T = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Operacji & " and Acc_Numer = '" & Konto_Techniczne.Replace("'", "''") & "'")
+                    konto_T = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Okresu & " and Acc_Numer = '" & Konto_Techniczne.Replace("'", "''") & "'")
                 End If
             Catch ex As Exception
                 TS_ProgressBar.Visible = False
@@ -61,34 +61,32 @@ Partial Public Class Form1
 
             Dim Tabela_ZKH As DataTable = Tabela_Select("ID, Lp, LpZapisuDziennika, NrZapisuDziennika, OpisDziennika, NrDowoduKsiegowego, RodzajDowodu, DataOperacji, DataDowodu, DataKsiegowania, DziennikKwotaOperacji, OpisOperacji, KodOperatora, CRC",
                                                         "dbo.JK_JPK_KR_ZK_Nag", "", " LP")
-            Dim DataView1 As New DataView(Tabela_ZKH)
+            Dim DataView_ZKH As New DataView(Tabela_ZKH)
             ' All lines are loaded once and narrowed per header by RowFilter in memory.
             Dim Tabela_ZK As DataTable = Tabela_Select("ID,  Lp, LpZapisu, NrZapisu, KodKontaWinien, KwotaWinien, KwotaWinienWaluta, KodWalutyWinien, OpisZapisuWinien, KodKontaMa, KwotaMa, KwotaMaWaluta, KodWalutyMa, OpisZapisuMa, CRC_Nag ",
                                                        "dbo.JK_JPK_KR_ZK")
-            Dim DataView2 As New DataView(Tabela_ZK)
+            Dim DataView_ZK As New DataView(Tabela_ZK)
 
             Form_Status_Dodaj_Opis("#SGeneruję Zapisy księgowe...")
             TSL_Status.Text = "Generuję Zapisy księgowe..."
             TS_ProgressBar.Visible = True
-            Dim waluta_W_Wn As String
-            Dim waluta_W_Ma As String
             Dim suma_Wn As Double = 0
             Dim suma_Ma As Double = 0
             'Optima7 
             Dim Dekret As CDNKH.Dekret
             Dim ZKH_Row As DataRow
-            Dim DekretElement_Lewa As CDNKH.DekretElement = Nothing
-            Dim DekretElement_Prawa As CDNKH.DekretElement = Nothing
+            Dim DekretElement_Ma As CDNKH.DekretElement = Nothing
+            Dim DekretElement_Wn As CDNKH.DekretElement = Nothing
             Dim kontoWN As CDNKH.Konto
             Dim kontoMA As CDNKH.Konto
             Dim id_dziennika As Integer
-            Dim czy_dziennik As Boolean = Rejestr_Odczytaj("Odczytuj dzinniki z pola").ToString.Trim.ToUpper = "RodzajDowodu".ToUpper
+            Dim czy_dziennik_z_RodzajuDowodu As Boolean = Rejestr_Odczytaj("Odczytuj dzinniki z pola").ToString.Trim.ToUpper = "RodzajDowodu".ToUpper
             Dim licznik_zapisow_dokumentow As Integer = 0
 
             Dim DZ_slownik As New Dictionary(Of String, Integer)
             ' Symbols are upper-cased here and the lookup key is upper-cased too, so journal
             ' matching ignores case. For duplicate symbols, the first id is kept.
-            Dim Dzienniki As DataTable = Tabela_Select("Dzi_DziId, UPPER ( Dzi_Symbol ) as Dzi_Symbol", "CDN.Dzienniki", "Dzi_OObId=" & ID_Operacji)
+            Dim Dzienniki As DataTable = Tabela_Select("Dzi_DziId, UPPER ( Dzi_Symbol ) as Dzi_Symbol", "CDN.Dzienniki", "Dzi_OObId=" & ID_Okresu)
             If Not IsNothing(Dzienniki) Then
                 If Dzienniki.Rows.Count > 0 Then
                     For Each wr As DataRow In Dzienniki.Rows
@@ -98,9 +96,9 @@ Partial Public Class Form1
                 End If
             End If
 
-            For indeks As Integer = 0 To DataView1.Count - 1
+            For indeks As Integer = 0 To DataView_ZKH.Count - 1
 
-                ZKH_Row = DataView1.Item(indeks).Row
+                ZKH_Row = DataView_ZKH.Item(indeks).Row
                 ' A header is processed only when its LP is among the selected values. Its lines
                 ' are then filtered by the header's CRC.
                 If (DGV_Zaznaczone.IndexOf(ZKH_Row("LP")) > -1) Then
@@ -110,7 +108,7 @@ Partial Public Class Form1
                     suma_Wn = 0
                     suma_Ma = 0
                     '---------------------------------------------------------
-                    DataView2.RowFilter = " CRC_NAG = '" & ZKH_Row("CRC") & "' "
+                    DataView_ZK.RowFilter = " CRC_NAG = '" & ZKH_Row("CRC") & "' "
                     '---------------------------------------------------------
                     Try
 
@@ -118,22 +116,22 @@ Partial Public Class Form1
                         JK_OPT_Sesja = JK_OPT_Login.CreateSession
                         ' Appending "" turns a DBNull document number into an empty string before
                         ' Trim.
-                        Dim numer_dowodud As String = (ZKH_Row("NrDowoduKsiegowego") & "").ToString.Trim
-                        Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ") Zakladam dokument " & numer_dowodud & " data księgowania: " _
+                        Dim numer_dowodu As String = (ZKH_Row("NrDowoduKsiegowego") & "").ToString.Trim
+                        Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ") Zakladam dokument " & numer_dowodu & " data księgowania: " _
                                                & IIf(CheckBox1.Checked, DateTimePicker_ZK_DataDokumentu.Value, ZKH_Row("DataKsiegowania")))
-                        TSL_Status.Text = "(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ") Zakladam dokument " & numer_dowodud & " data księgowania: " _
+                        TSL_Status.Text = "(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ") Zakladam dokument " & numer_dowodu & " data księgowania: " _
                             & IIf(CheckBox1.Checked, DateTimePicker_ZK_DataDokumentu.Value, ZKH_Row("DataKsiegowania"))
 
                         ' The journal symbol comes from the form's fixed journal when that option
                         ' is ticked. Otherwise it comes from RodzajDowodu or OpisDziennika, as
                         ' configured. On a miss, TryGetValue sets id_dziennika to 0.
-                        DZ_slownik.TryGetValue(IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika"))).ToString.ToUpper, id_dziennika)
+                        DZ_slownik.TryGetValue(IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik_z_RodzajuDowodu, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika"))).ToString.ToUpper, id_dziennika)
                         Dekret = JK_OPT_Sesja.CreateObject("CDN.Dekrety").AddNew
 
-                        Dekret.OObId = ID_Operacji
+                        Dekret.OObId = ID_Okresu
                         ' A missing journal is only logged. The document is still built, with
                         ' DziID 0.
-                        If id_dziennika = Nothing Then Form_Status_Dodaj_Opis("#CBrak dziennika: " & IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika"))))
+                        If id_dziennika = Nothing Then Form_Status_Dodaj_Opis("#CBrak dziennika: " & IIf(CheckBox_Ten_Dziennik.Checked, ComboBox_ZK_Dziennik.Text, IIf(czy_dziennik_z_RodzajuDowodu, ZKH_Row("RodzajDowodu"), ZKH_Row("OpisDziennika"))))
 
                         Dekret.DziID = id_dziennika
                         ' Bufor = 1 keeps the document as a draft rather than posting it.
@@ -150,107 +148,107 @@ Partial Public Class Form1
                             Dekret.DataOpe = ZKH_Row("DataOperacji")
                         End If
 
-                        Dekret.Dokument = numer_dowodud
+                        Dekret.Dokument = numer_dowodu
 
                         Dekret.Opis = ZKH_Row("OpisDziennika")
                         Dim elementy As CDNKH.DekretElementy = Dekret.Elementy
-                        For Each v1 As DataRowView In DataView2 'bo musze wiedziec o co mi chodzi
+                        For Each pozycja_ZK As DataRowView In DataView_ZK 'bo musze wiedziec o co mi chodzi
 
-                            Dim wn As Double = v1("KwotaWinien")
-                            Dim wn_w As Double = v1("KwotaWinienWaluta")
+                            Dim wn As Double = pozycja_ZK("KwotaWinien")
+                            Dim wn_w As Double = pozycja_ZK("KwotaWinienWaluta")
                             ' A line with both amounts zero adds no debit element. Each line can
                             ' add up to two elements: one debit and one credit.
                             If wn <> 0 Or wn_w <> 0 Then
-                                DekretElement_Prawa = elementy.AddNew
+                                DekretElement_Wn = elementy.AddNew
 
                                 ' Only the first non-empty line of the account code is used. A
                                 ' literal "null" is removed, and quotes are doubled for the
                                 ' filter.
-                                kontoWN = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Operacji & " and Acc_Numer = '" & (JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(v1("KodKontaWinien"), vbCrLf, StringSplitOptions.RemoveEmptyEntries)(0).ToString.Trim.Replace("null", "").Replace("'", "''")) & "'")
+                                kontoWN = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Okresu & " and Acc_Numer = '" & (JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(pozycja_ZK("KodKontaWinien"), vbCrLf, StringSplitOptions.RemoveEmptyEntries)(0).ToString.Trim.Replace("null", "").Replace("'", "''")) & "'")
 
-                                DekretElement_Prawa.KontoWn = kontoWN
+                                DekretElement_Wn.KontoWn = kontoWN
                                 'slownik i pracownik 
                                 If kontoWN.SlownikTyp > 0 And kontoWN.SlownikId > 0 Then
                                     ' The dictionary is copied only when the account has both a
                                     ' positive type and a positive id.
-                                    DekretElement_Prawa.SlownikKSI = kontoWN.SlownikKSI
-                                    DekretElement_Prawa.SlownikId = kontoWN.SlownikId
+                                    DekretElement_Wn.SlownikKSI = kontoWN.SlownikKSI
+                                    DekretElement_Wn.SlownikId = kontoWN.SlownikId
                                 End If
 
                                 'DataOpe
-                                DekretElement_Prawa.Dokument = numer_dowodud
-                                DekretElement_Prawa.Opis = v1("OpisZapisuWinien")
-                                DekretElement_Prawa.DataWys = Dekret.DataWys
-                                DekretElement_Prawa.DataOpe = Dekret.DataOpe
+                                DekretElement_Wn.Dokument = numer_dowodu
+                                DekretElement_Wn.Opis = pozycja_ZK("OpisZapisuWinien")
+                                DekretElement_Wn.DataWys = Dekret.DataWys
+                                DekretElement_Wn.DataOpe = Dekret.DataOpe
 
                                 'waluty
-                                If v1("KodWalutyWinien").ToString.Trim <> "" And v1("KodWalutyWinien").ToString.Trim.ToUpper() <> "PLN" Then
+                                If pozycja_ZK("KodWalutyWinien").ToString.Trim <> "" And pozycja_ZK("KodWalutyWinien").ToString.Trim.ToUpper() <> "PLN" Then
                                     ' A currency is set only for a non-empty code other than PLN.
                                     ' Otherwise the amount is booked in PLN as it is.
-                                    DekretElement_Prawa.Waluta = JK_OPT_Sesja.CreateObject("CDN.Waluty").item(" WNa_Symbol = '" & v1("KodWalutyWinien").ToString.Trim.Replace("'", "''") & "' ")
+                                    DekretElement_Wn.Waluta = JK_OPT_Sesja.CreateObject("CDN.Waluty").item(" WNa_Symbol = '" & pozycja_ZK("KodWalutyWinien").ToString.Trim.Replace("'", "''") & "' ")
 
                                     If RodzajKursu = -1 Then 'nieokreślony
-                                        DekretElement_Prawa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
-                                        DekretElement_Prawa.PrzeliczPoZmianieWaluty("DeE_Waluta")
+                                        DekretElement_Wn.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
+                                        DekretElement_Wn.PrzeliczPoZmianieWaluty("DeE_Waluta")
                                         oo()
                                     ElseIf RodzajKursu = 1 Then 'ręczny
                                         ' With no foreign amount, only the PLN amount is stored,
                                         ' under rate type -1.
                                         If wn_w = 0 Then
-                                            DekretElement_Prawa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
-                                            DekretElement_Prawa.Kwota = wn
+                                            DekretElement_Wn.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
+                                            DekretElement_Wn.Kwota = wn
                                             oo()
                                         Else
-                                            DekretElement_Prawa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
+                                            DekretElement_Wn.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
                                             ' The manual rate is derived from the file's own pair
                                             ' of amounts, rounded to 4 places with midpoints away
                                             ' from zero. For example, 430.50 PLN over 100.00 in
                                             ' the foreign currency gives 4.3050. This branch runs
                                             ' only when wn_w is non-zero, so the division is
                                             ' defined.
-                                            DekretElement_Prawa.KursL = Math.Round(wn / wn_w, 4, MidpointRounding.AwayFromZero)
-                                            DekretElement_Prawa.KwotaWal = wn_w
-                                            DekretElement_Prawa.PrzeliczPoZmianieWaluty("DeE_Waluta")
+                                            DekretElement_Wn.KursL = Math.Round(wn / wn_w, 4, MidpointRounding.AwayFromZero)
+                                            DekretElement_Wn.KwotaWal = wn_w
+                                            DekretElement_Wn.PrzeliczPoZmianieWaluty("DeE_Waluta")
                                             oo()
                                         End If
 
                                     Else 'wg. dnia (RodzajKursu = 3)
                                         ' Only the foreign amount is given here. The rate type is
                                         ' not set, and the recalculation derives the rest.
-                                        DekretElement_Prawa.KwotaWal = wn_w 'oblicza kwote WN
-                                        DekretElement_Prawa.PrzeliczPoZmianieWaluty("DeE_Waluta")
+                                        DekretElement_Wn.KwotaWal = wn_w 'oblicza kwote WN
+                                        DekretElement_Wn.PrzeliczPoZmianieWaluty("DeE_Waluta")
                                         oo()
                                     End If
-                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoWN.Numer & "   kurs= " & Format(DekretElement_Prawa.KursL, "####0.0000") _
-                                                           & " kwota WN:" & Format(DekretElement_Prawa.Kwota, "#######0.00") & " kwota WN wal:" & Format(DekretElement_Prawa.KwotaWal, "#######0.00"))
+                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoWN.Numer & "   kurs= " & Format(DekretElement_Wn.KursL, "####0.0000") _
+                                                           & " kwota WN:" & Format(DekretElement_Wn.Kwota, "#######0.00") & " kwota WN wal:" & Format(DekretElement_Wn.KwotaWal, "#######0.00"))
 
                                 Else 'niema waluty
-                                    DekretElement_Prawa.Kwota = wn
-                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoWN.Numer & " kwota WN:" & Format(DekretElement_Prawa.Kwota, "#######0.00"))
+                                    DekretElement_Wn.Kwota = wn
+                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoWN.Numer & " kwota WN:" & Format(DekretElement_Wn.Kwota, "#######0.00"))
                                 End If
 
                                 ' Amounts on accounts of type 6 stay out of both sums, so they
                                 ' never cause a rounding balance entry.
-                                If DekretElement_Prawa.KontoWn.TypKonta <> 6 Then 'konto pozabilansowe
+                                If DekretElement_Wn.KontoWn.TypKonta <> 6 Then 'konto pozabilansowe
                                     ' The sum takes the PLN amount after currency conversion, so
                                     ' any rounding from the rate shows up in the Wn/Ma difference.
-                                    suma_Wn += DekretElement_Prawa.Kwota
+                                    suma_Wn += DekretElement_Wn.Kwota
                                 Else
                                     oo()
                                 End If
 
-                                If DekretElement_Prawa.KontoWn.Rozrachunkowe = 1 Then
+                                If DekretElement_Wn.KontoWn.Rozrachunkowe = 1 Then
                                     Try
                                         If czy_zapisywac_rozrachunki Then
-                                            DekretElement_Prawa.Platnosci = 1
+                                            DekretElement_Wn.Platnosci = 1
                                             ' The flag is read back, so the form and term are set
                                             ' only if the element kept Platnosci = 1.
-                                            If DekretElement_Prawa.Platnosci = 1 Then
-                                                DekretElement_Prawa.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa= 'przelew' ")
+                                            If DekretElement_Wn.Platnosci = 1 Then
+                                                DekretElement_Wn.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa= 'przelew' ")
                                                 ' The due date is the operation date plus the form's
                                                 ' days. For example, a form with Termin 14 gives a
                                                 ' due date 14 days after the operation date.
-                                                DekretElement_Prawa.Termin = DekretElement_Prawa.DataOpe.AddDays(DekretElement_Prawa.FormaPlatnosci.Termin)
+                                                DekretElement_Wn.Termin = DekretElement_Wn.DataOpe.AddDays(DekretElement_Wn.FormaPlatnosci.Termin)
                                             End If
                                         End If
                                     Catch ex As Exception
@@ -262,76 +260,76 @@ Partial Public Class Form1
                             End If
                             '---------------------------------------------------------------------
                             '---------------------------------------------------------------------
-                            Dim ma As Double = v1("KwotaMa")
-                            Dim ma_w As Double = v1("KwotaMaWaluta")
+                            Dim ma As Double = pozycja_ZK("KwotaMa")
+                            Dim ma_w As Double = pozycja_ZK("KwotaMaWaluta")
 
                             If ma <> 0 Or ma_w <> 0 Then
-                                DekretElement_Lewa = elementy.AddNew
+                                DekretElement_Ma = elementy.AddNew
 
-                                kontoMA = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Operacji & " and Acc_Numer = '" & (JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(v1("KodKontaMa"), vbCrLf, StringSplitOptions.RemoveEmptyEntries)(0).ToString.Trim.Replace("null", "").Replace("'", "''")) & "'")
+                                kontoMA = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & ID_Okresu & " and Acc_Numer = '" & (JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(pozycja_ZK("KodKontaMa"), vbCrLf, StringSplitOptions.RemoveEmptyEntries)(0).ToString.Trim.Replace("null", "").Replace("'", "''")) & "'")
 
-                                DekretElement_Lewa.KontoMa = kontoMA
+                                DekretElement_Ma.KontoMa = kontoMA
                                 'slownik i pracownik 
                                 If kontoMA.SlownikTyp > 0 And kontoMA.SlownikId > 0 Then
-                                    DekretElement_Lewa.SlownikKSI = kontoMA.SlownikKSI
-                                    DekretElement_Lewa.SlownikId = kontoMA.SlownikId
+                                    DekretElement_Ma.SlownikKSI = kontoMA.SlownikKSI
+                                    DekretElement_Ma.SlownikId = kontoMA.SlownikId
                                 End If
 
                                 'DataOpe
-                                DekretElement_Lewa.Dokument = numer_dowodud
-                                DekretElement_Lewa.Opis = v1("OpisZapisuMa")
-                                DekretElement_Lewa.DataWys = Dekret.DataWys
-                                DekretElement_Lewa.DataOpe = Dekret.DataOpe
+                                DekretElement_Ma.Dokument = numer_dowodu
+                                DekretElement_Ma.Opis = pozycja_ZK("OpisZapisuMa")
+                                DekretElement_Ma.DataWys = Dekret.DataWys
+                                DekretElement_Ma.DataOpe = Dekret.DataOpe
 
                                 'waluty
-                                If v1("KodWalutyMa").ToString.Trim <> "" And v1("KodWalutyMa").ToString.Trim.ToUpper() <> "PLN" Then
-                                    DekretElement_Lewa.Waluta = JK_OPT_Sesja.CreateObject("CDN.Waluty").item(" WNa_Symbol = '" & v1("KodWalutyMa").ToString.Trim.Replace("'", "''") & "' ")
+                                If pozycja_ZK("KodWalutyMa").ToString.Trim <> "" And pozycja_ZK("KodWalutyMa").ToString.Trim.ToUpper() <> "PLN" Then
+                                    DekretElement_Ma.Waluta = JK_OPT_Sesja.CreateObject("CDN.Waluty").item(" WNa_Symbol = '" & pozycja_ZK("KodWalutyMa").ToString.Trim.Replace("'", "''") & "' ")
 
                                     If RodzajKursu = -1 Then 'nieokreślony
-                                        DekretElement_Lewa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
+                                        DekretElement_Ma.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
                                         oo()
                                     ElseIf RodzajKursu = 1 Then 'ręczny
                                         If ma_w = 0 Then
-                                            DekretElement_Lewa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
-                                            DekretElement_Lewa.Kwota = ma
+                                            DekretElement_Ma.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = -1")
+                                            DekretElement_Ma.Kwota = ma
                                             oo()
                                         Else
 
-                                            DekretElement_Lewa.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
+                                            DekretElement_Ma.TypKursuWaluty = JK_OPT_Sesja.CreateObject("CDN.TypyKursowWalut").item("Wku_WkuID = 1")
                                             ' The same derivation as on the debit side applies
                                             ' here. For example, 1000.00 PLN over 233.33 gives
                                             ' 4.28577..., which rounds to 4.2858.
-                                            DekretElement_Lewa.KursL = Math.Round(ma / ma_w, 4, MidpointRounding.AwayFromZero)
-                                            DekretElement_Lewa.KwotaWal = ma_w
-                                            DekretElement_Lewa.PrzeliczPoZmianieWaluty("DeE_Waluta")
+                                            DekretElement_Ma.KursL = Math.Round(ma / ma_w, 4, MidpointRounding.AwayFromZero)
+                                            DekretElement_Ma.KwotaWal = ma_w
+                                            DekretElement_Ma.PrzeliczPoZmianieWaluty("DeE_Waluta")
                                             oo()
                                         End If
 
                                     Else 'wg. dnia (RodzajKursu = 3)
-                                        DekretElement_Lewa.KwotaWal = ma_w 'oblicza kwote
-                                        DekretElement_Lewa.PrzeliczPoZmianieWaluty("DeE_Waluta")
+                                        DekretElement_Ma.KwotaWal = ma_w 'oblicza kwote
+                                        DekretElement_Ma.PrzeliczPoZmianieWaluty("DeE_Waluta")
                                         oo()
                                     End If
-                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoMA.Numer & "   kurs= " & Format(DekretElement_Lewa.KursL, "####0.0000") _
-                                                           & " kwota MA:" & Format(DekretElement_Lewa.Kwota, "#######0.00") & " kwota MA wal:" & Format(DekretElement_Lewa.KwotaWal, "#######0.00"))
+                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoMA.Numer & "   kurs= " & Format(DekretElement_Ma.KursL, "####0.0000") _
+                                                           & " kwota MA:" & Format(DekretElement_Ma.Kwota, "#######0.00") & " kwota MA wal:" & Format(DekretElement_Ma.KwotaWal, "#######0.00"))
 
                                 Else 'niema waluty
-                                    DekretElement_Lewa.Kwota = ma
-                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoMA.Numer & " kwota MA:" & Format(DekretElement_Lewa.Kwota, "#######0.00"))
+                                    DekretElement_Ma.Kwota = ma
+                                    Form_Status_Dodaj_Opis("(" & licznik_zapisow_dokumentow & " z " & DGV_Zaznaczone.Count & ")   konto: " & kontoMA.Numer & " kwota MA:" & Format(DekretElement_Ma.Kwota, "#######0.00"))
                                 End If
 
-                                If DekretElement_Lewa.KontoMa.TypKonta <> 6 Then 'konto pozabilansowe
-                                    suma_Ma += DekretElement_Lewa.Kwota
+                                If DekretElement_Ma.KontoMa.TypKonta <> 6 Then 'konto pozabilansowe
+                                    suma_Ma += DekretElement_Ma.Kwota
                                 Else
                                     oo()
                                 End If
-                                If DekretElement_Lewa.KontoMa.Rozrachunkowe = 1 Then
+                                If DekretElement_Ma.KontoMa.Rozrachunkowe = 1 Then
                                     Try
                                         If czy_zapisywac_rozrachunki Then
-                                            DekretElement_Lewa.Platnosci = 1
-                                            If DekretElement_Lewa.Platnosci = 1 Then
-                                                DekretElement_Lewa.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa= 'przelew' ")
-                                                DekretElement_Lewa.Termin = DekretElement_Lewa.DataOpe.AddDays(DekretElement_Lewa.FormaPlatnosci.Termin)
+                                            DekretElement_Ma.Platnosci = 1
+                                            If DekretElement_Ma.Platnosci = 1 Then
+                                                DekretElement_Ma.FormaPlatnosci = JK_OPT_Sesja.CreateObject("CDN.FormyPlatnosci").Item("FPl_Nazwa= 'przelew' ")
+                                                DekretElement_Ma.Termin = DekretElement_Ma.DataOpe.AddDays(DekretElement_Ma.FormaPlatnosci.Termin)
                                             End If
                                         End If
                                     Catch ex As Exception
@@ -355,7 +353,7 @@ Partial Public Class Form1
 
                         ' The sums and the last element of each side are passed in so the rounding
                         ' difference can be booked on the technical account.
-                        Call Uzupelnianie_Groszowek(suma_Ma, suma_Wn, Konto_Techniczne, ID_Operacji, elementy, DekretElement_Prawa, DekretElement_Lewa)
+                        Call Uzupelnianie_Groszowek(suma_Ma, suma_Wn, Konto_Techniczne, ID_Okresu, elementy, DekretElement_Wn, DekretElement_Ma)
                         ' A True result stops the whole import, including the headers that are
                         ' still waiting.
                         If Kontrola_Bilansowania_i_Zapis(suma_Ma, suma_Wn, licznik_zapisow_dokumentow, DGV_Zaznaczone, Dekret) Then Exit For
