@@ -8,7 +8,7 @@ Imports System.IO
 Partial Public Class Form1
     Inherits JK_Bibliotekax_4.Form_Pusta
 
-    Private Function Kontrola_Bilansowania_i_Zapis(ByRef KwotaMa, ByRef KwotaWn, ByRef licznik, ByRef pZ_Index, ByRef rDek) As Boolean
+    Private Function Kontrola_Bilansowania_i_Zapis(ByRef KwotaMa, ByRef KwotaWn, ByRef licznik, ByRef Zaznaczone_Naglowki, ByRef rDek) As Boolean
         ' Both sides are compared at two decimals, rounded away from zero. An unbalanced document
         ' is never saved.
         If Math.Round(KwotaMa, 2, MidpointRounding.AwayFromZero) <> Math.Round(KwotaWn, 2, MidpointRounding.AwayFromZero) Then
@@ -16,11 +16,11 @@ Partial Public Class Form1
             Return False
         End If
 
-        JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#S(" & licznik & " z " & pZ_Index.Count & ") Zapisuję dokument do Optimy...")
-        Me.TSL_Status.Text = "(" & licznik & " z " & pZ_Index.Count & ") Zapisuję dokument do Optimy..."
+        JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#S(" & licznik & " z " & Zaznaczone_Naglowki.Count & ") Zapisuję dokument do Optimy...")
+        Me.TSL_Status.Text = "(" & licznik & " z " & Zaznaczone_Naglowki.Count & ") Zapisuję dokument do Optimy..."
         Call JK_OPT_Sesja.Save
-        JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#Z(" & licznik & " z " & pZ_Index.Count & ") Zapisano dokument " & rDek.IdentKsiegText & " do Optimy.")
-        Me.TSL_Status.Text = "(" & licznik & " z " & pZ_Index.Count & ") Zapisano dokument " & rDek.IdentKsiegText & " do Optimy."
+        JK_Bibliotekax_4.Module_Form_Status.Form_Status_Dodaj_Opis("#Z(" & licznik & " z " & Zaznaczone_Naglowki.Count & ") Zapisano dokument " & rDek.IdentKsiegText & " do Optimy.")
+        Me.TSL_Status.Text = "(" & licznik & " z " & Zaznaczone_Naglowki.Count & ") Zapisano dokument " & rDek.IdentKsiegText & " do Optimy."
         'licencje DEMO
         If _Licencja_Ile_Pozycji_DEMO_MAX > 0 Then
             ' Each saved document counts one demo position. True is returned only when the limit
@@ -54,19 +54,19 @@ Partial Public Class Form1
                 okno.TSSL_Label_Tytul.Text = "Dokument nie bilansuje się!"
                 okno.Label.Text = "Kwota WN= " & KwotaWn & " MA= " & KwotaMa & vbNewLine & "Wskaż numer konta dla zapisu technicznego"
                 If okno.ShowDialog = DialogResult.OK Then
-                    Dim KontoTechniczne_Train As String = ""
+                    Dim KontoTechniczne_Wybrane As String = ""
 
 
                     ' A chosen list value wins; typed text is used only when nothing is selected.
                     If Not IsNothing(okno.ComboBox1.SelectedValue) Then
-                        KontoTechniczne_Train = okno.ComboBox1.SelectedValue.ToString.Trim
+                        KontoTechniczne_Wybrane = okno.ComboBox1.SelectedValue.ToString.Trim
                     ElseIf okno.ComboBox1.Text <> "" Then
-                        KontoTechniczne_Train = okno.ComboBox1.Text.Trim
+                        KontoTechniczne_Wybrane = okno.ComboBox1.Text.Trim
                     End If
 
                     ' Quotes are doubled so an account number containing an apostrophe still forms
                     ' a valid filter.
-                    Dim Konto_optima As CDNKH.Konto = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & OObId & " and Acc_Numer = '" & KontoTechniczne_Train.Replace("'", "''") & "'")
+                    Dim Konto_optima As CDNKH.Konto = JK_OPT_Sesja.CreateObject("CDN.Konta").item("Acc_OObId = " & OObId & " and Acc_Numer = '" & KontoTechniczne_Wybrane.Replace("'", "''") & "'")
                     'dodanie do elementey dekretów brakującej kwoty
                     If KwotaWn < KwotaMa Then
                         ElementWN = Elementy.AddNew()
@@ -202,12 +202,12 @@ Partial Public Class Form1
         ' The '-XXXXXXX' seed keeps the IN list from being empty when no currency is active, so
         ' the query stays valid. Each symbol gets a leading underscore: "201-1_EUR" ends in "_EUR"
         ' and gets Waluta "EUR". RIGHT(..., 3) assumes three-letter symbols.
-        Dim respond As String = "'-XXXXXXX'"
+        Dim listaSufiksowWalut As String = "'-XXXXXXX'"
         For Each row As DataRow In dtWaluty.Rows
-            respond = respond & ",'_" & row("WNa_Symbol") & "'"
+            listaSufiksowWalut = listaSufiksowWalut & ",'_" & row("WNa_Symbol") & "'"
         Next
 
-        Tabela_WykonajPolecenie("UPDATE JK_JPK_KR_PlanKont SET Waluta = RIGHT(Numer_konta, 3) WHERE (RIGHT(Numer_konta, 4) IN (" & respond & "))")
+        Tabela_WykonajPolecenie("UPDATE JK_JPK_KR_PlanKont SET Waluta = RIGHT(Numer_konta, 3) WHERE (RIGHT(Numer_konta, 4) IN (" & listaSufiksowWalut & "))")
 
 
         Form_Status_Dodaj_Opis("#SUzupełniam waluty w planie kont na podstawie zapisów księgowych...")
@@ -276,7 +276,7 @@ select * from dbo.JK_JPK_KR_PlanKont where len(waluta) > 3 order by len(waluta) 
 "
 
         Dim dt As DataTable
-        dt = CType(Tabela_WykonajPolecenie_ExecuteReader(sql), DataTable)
+        dt = Tabela_WykonajPolecenie_ExecuteReader(sql)
 
         ' The plan grid is refreshed before the question, so the new currencies are already
         ' visible.
