@@ -11,13 +11,13 @@ Partial Public Class Form1
         ' The database name comes from Connection_Baza, but the server and credentials come from
         ' the Module_JK_Tabele settings. The connection string must contain "Initial Catalog=",
         ' and the name ends at the next semicolon.
-        Dim Initial_Catalog2 As String = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
-        Initial_Catalog2 = Initial_Catalog2.Split(";"c)(0)
-        Dim strConnString2 As String = "Data Source=" & Module_JK_Tabele._Serwer & ";Initial Catalog=" & Initial_Catalog2 & ";" & IIf(Module_JK_Tabele._Serwer_Integrated_Security, "Integrated Security=True", "user id=" & Module_JK_Tabele._Serwer_User & ";password=" & Module_JK_Tabele._Serwer_Haslo).ToString & ";Connection Timeout=" & Module_JK_Tabele._Serwer_SQL_CommandTimeout
+        Dim Initial_Catalog As String = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
+        Initial_Catalog = Initial_Catalog.Split(";"c)(0)
+        Dim strConnString As String = "Data Source=" & Module_JK_Tabele._Serwer & ";Initial Catalog=" & Initial_Catalog & ";" & IIf(Module_JK_Tabele._Serwer_Integrated_Security, "Integrated Security=True", "user id=" & Module_JK_Tabele._Serwer_User & ";password=" & Module_JK_Tabele._Serwer_Haslo).ToString & ";Connection Timeout=" & Module_JK_Tabele._Serwer_SQL_CommandTimeout
 
         ' Pobierz aktualne max(Lp) z docelowej tabeli
         Dim maxLp As Integer = 0
-        Using con As New SqlConnection(strConnString2)
+        Using con As New SqlConnection(strConnString)
             con.Open()
             ' Lp is stored as text, so it is cast to INT to get the numeric maximum, because "10"
             ' would sort below "9" as text. Every existing Lp must be numeric. An empty table
@@ -86,7 +86,7 @@ Partial Public Class Form1
 
         ' Zapisz dane docelowo
         If oDTb.Rows.Count > 0 Then
-            Using bulkCopy As New SqlBulkCopy(strConnString2)
+            Using bulkCopy As New SqlBulkCopy(strConnString)
                 bulkCopy.DestinationTableName = "dbo.JK_JPK_KR_PlanKont"
                 bulkCopy.ColumnMappings.Add("Lp", "Lp")
                 bulkCopy.ColumnMappings.Add("Numer_konta", "Numer_konta")
@@ -99,8 +99,8 @@ Partial Public Class Form1
                 bulkCopy.WriteToServer(oDTb)
             End Using
             Application.DoEvents()
-            Using test_ID As New SqlConnection(strConnString2)
-                test_ID.Open()
+            Using conUpdate As New SqlConnection(strConnString)
+                conUpdate.Open()
 
                 ' This must run after the bulk copy, because it joins to the new sub-accounts.
                 ' Turnover rows move to the _PLN sub-account only where one exists; other rows
@@ -113,9 +113,9 @@ Partial Public Class Form1
                 ON pk.Numer_konta = (ois.Numer_konta + '_PLN')
             WHERE pk.Waluta = 'PLN' or pk.Waluta = '';"
 
-                Using cmdTest As New SqlCommand(sqlUpdate, test_ID)
-                    cmdTest.CommandTimeout = CInt(Module_JK_Tabele._Serwer_SQL_CommandTimeout)
-                    cmdTest.ExecuteNonQuery()
+                Using cmdUpdateOiS As New SqlCommand(sqlUpdate, conUpdate)
+                    cmdUpdateOiS.CommandTimeout = Module_JK_Tabele._Serwer_SQL_CommandTimeout
+                    cmdUpdateOiS.ExecuteNonQuery()
                 End Using
                 Application.DoEvents()
                 ' Journal lines whose currency is empty, NULL or PLN point to the _PLN
@@ -163,8 +163,8 @@ Partial Public Class Form1
             END;"
 
                 ' use a SqlCommand
-                Using cmdUpdateZK As New SqlCommand(sqlUpdate_ZK, test_ID)
-                    cmdUpdateZK.CommandTimeout = CInt(Module_JK_Tabele._Serwer_SQL_CommandTimeout)
+                Using cmdUpdateZK As New SqlCommand(sqlUpdate_ZK, conUpdate)
+                    cmdUpdateZK.CommandTimeout = Module_JK_Tabele._Serwer_SQL_CommandTimeout
                     cmdUpdateZK.ExecuteNonQuery()
                 End Using
                 Application.DoEvents()
@@ -181,18 +181,18 @@ Partial Public Class Form1
                 ELSE Slownik 
             END
         WHERE Numer_konta = @NumerKonta;"
-            Using test_konto As New SqlConnection(strConnString2)
-                test_konto.Open()
-                Using cmdPkt As New SqlCommand(sqlFinalUpdate, test_konto)
-                    cmdPkt.CommandTimeout = CInt(Module_JK_Tabele._Serwer_SQL_CommandTimeout)
+            Using conFinalUpdate As New SqlConnection(strConnString)
+                conFinalUpdate.Open()
+                Using cmdFinalUpdate As New SqlCommand(sqlFinalUpdate, conFinalUpdate)
+                    cmdFinalUpdate.CommandTimeout = Module_JK_Tabele._Serwer_SQL_CommandTimeout
                     ' The parameter is created once and reused for every account; only its value
                     ' changes per row.
                     Dim pNr As New SqlParameter("@NumerKonta", SqlDbType.NVarChar, 50)
-                    cmdPkt.Parameters.Add(pNr)
+                    cmdFinalUpdate.Parameters.Add(pNr)
 
                     For Each row As DataRow In pT.Rows
                         pNr.Value = row("Numer_konta").ToString()
-                        cmdPkt.ExecuteNonQuery()
+                        cmdFinalUpdate.ExecuteNonQuery()
                     Next
                 End Using
             End Using
