@@ -113,15 +113,11 @@ Partial Public Class Form1
                                             },
                         .DGV_ColumnHeaderText = "Nazwa konta"
                               })
-        Dim co As String = ""
-        Dim ca As String = ""
-        ca = "'"
-        co = "', '"
         ' Builds a quoted list from the account type combo's items for the "not in" test. For
         ' example, items A, B and C give 'A', 'B', 'C'. Item texts go in as they are, so none may
         ' contain a single quote. The list is taken once, here, so items added to the combo later
         ' are not part of the rule.
-        Dim _Where_Warunki_TypKonta = ca & String.Join(co, ComboBox_TypKonta.Items.Cast(Of Object).Select(Function(x) x.ToString())) & "'"
+        Dim _Where_Warunki_TypKonta = "'" & String.Join("', '", ComboBox_TypKonta.Items.Cast(Of Object).Select(Function(x) x.ToString())) & "'"
 
         ' Red when the account type is not one of the items the type combo held at load time.
         Kol_Nag_DGV_PK.AddNew(New Kolumna_Class With {
