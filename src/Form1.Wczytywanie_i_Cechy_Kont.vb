@@ -275,7 +275,6 @@ Partial Public Class Form1
 
         If zaznaczoneWiersze_List.Count > 0 Then
 
-            '======================= ZBIORCZE ROZWIĄZANIE =======================
             Dim tb As DataTable = DGV_PlanKont.DataSource
 
             'stabilne posortowanie w pamięci (hierarchicznie po Numer_Konta)
@@ -285,10 +284,8 @@ Partial Public Class Form1
             ' their parent in this order. It stops at the first row that breaks the prefix.
             tb = tb.DefaultView.ToTable()
 
-            'WYBRANO_ID jako zbiór unikalnych ID
-            Dim targetIds As New HashSet(Of Integer)(
-                        zaznaczoneWiersze_List_IDAutoIncrement.Select(Function(x) Convert.ToInt32(x))
-                    )
+            'zbiór unikalnych ID zaznaczonych wierszy
+            Dim targetIds As New HashSet(Of Integer)(zaznaczoneWiersze_List_IDAutoIncrement)
 
             'selektor: tylko wiersz, którego Column_ID_AutoIncrement jest w targetIds
             Dim zaznaczoneWierszeDataRows As New List(Of DataRow)
