@@ -11,14 +11,14 @@ Public Class Form5
     Public JKDGV_Slownik_Plik As JK_Bibliotekax_4.JKDGV_Class
     Public JKDGV_Slownik_Optima As JK_Bibliotekax_4.JKDGV_Class
     ''' <summary>
-    ''' While True, the combo and radio handlers return at once. Setting SelectedIndex in Form3_Load
-    ''' would otherwise reload the grids before Form1_Shown has created JKDGV_Slownik_Plik and
+    ''' While True, the combo and radio handlers return at once. Setting SelectedIndex in Form5_Load
+    ''' would otherwise reload the grids before Form5_Shown has created JKDGV_Slownik_Plik and
     ''' JKDGV_Slownik_Optima.
     ''' </summary>
     Private _load As Boolean = True
     Private Lista_Kolumn_SlownikPlik As New JK_Bibliotekax_4.JKDGV_Class.Kolumny_Class()
     Private Lista_Kolumn_SlownikOptima As New JK_Bibliotekax_4.JKDGV_Class.Kolumny_Class()
-    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form5_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
         SS_Dolny.Visible = False
@@ -214,8 +214,8 @@ Public Class Form5
 
         ' The stored value must be 0 or 1, because any other index makes SelectedIndex throw. The
         ' default 0 selects "Kontrahenci" on first run.
-        Dim paramofset As String = CStr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj_DopiszJakNieMa("Mapowania Typ_Slownika", 0))
-        ComboBox_Typ_Slownika.SelectedIndex = CInt(paramofset)
+        Dim typSlownika_Indeks As String = CStr(JK_Bibliotekax_4.JK_Rejestry.Rejestr_Odczytaj_DopiszJakNieMa("Mapowania Typ_Slownika", 0))
+        ComboBox_Typ_Slownika.SelectedIndex = CInt(typSlownika_Indeks)
 
         System.Windows.Forms.Application.DoEvents()
 
@@ -228,7 +228,7 @@ Public Class Form5
         DGV_Slownik_Plik.ShowCellToolTips = True
         DGV_Slownik_Optima.ShowCellToolTips = True
 
-        ' The form stays disabled until Form1_Shown has built and loaded both grids.
+        ' The form stays disabled until Form5_Shown has built and loaded both grids.
         Me.Enabled = False
     End Sub
 
@@ -236,7 +236,7 @@ Public Class Form5
     ''' The grids are built after the form is shown so the loading labels are painted first. The
     ''' DoEvents calls let the form redraw between the slow steps.
     ''' </summary>
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub Form5_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         ' The FROM clause pairs each account with its mapping by taking Slownik up to its first
         ' hyphen. For example, "Kontrahenci - pozycja Słownika" gives "Kontrahenci ", which equals
@@ -322,24 +322,24 @@ Nothing
     Function SprawdzUnikalnoscDGV(dgv As DataGridView) As Boolean
         Dim unikalneMapowania As New HashSet(Of String)()
         Dim duplikaty As New List(Of String)()
-        Dim k() As String
+        Dim segmenty() As String
         For Each row As DataGridViewRow In dgv.Rows
             If Not row.IsNewRow Then
                 Dim numerKonta As String = (If(row.Cells("Numer_Konta").Value?.ToString(), "")).Trim()
-                k = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(numerKonta, "-", StringSplitOptions.None) ' musimy obciac ostatni fragment jesli jest konczacy walutą 
+                segmenty = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(numerKonta, "-", StringSplitOptions.None) ' musimy obciac ostatni fragment jesli jest konczacy walutą 
                 Dim walutaWRowie As String = (If(row.Cells("Waluta").Value?.ToString(), "")).Trim()
                 Dim numerKontaBezWaluty As String = ""
 
-                If k.Length = 1 Then
-                    numerKontaBezWaluty = k(0)
-                ElseIf k.Length >= 2 Then
-                    If k(k.Length - 1) = walutaWRowie Then
+                If segmenty.Length = 1 Then
+                    numerKontaBezWaluty = segmenty(0)
+                ElseIf segmenty.Length >= 2 Then
+                    If segmenty(segmenty.Length - 1) = walutaWRowie Then
                         ' Drops the element just before the currency and keeps the currency last.
-                        Dim frag = k.Where(Function(val, index) index <> k.Length - 2)
+                        Dim frag = segmenty.Where(Function(val, index) index <> segmenty.Length - 2)
                         numerKontaBezWaluty = String.Join("-", frag)
                     Else
                         ' Ostatni fragment to nie waluta - usuwamy ostatni
-                        Dim frag = k.Take(k.Length - 1)
+                        Dim frag = segmenty.Take(segmenty.Length - 1)
                         numerKontaBezWaluty = String.Join("-", frag)
                     End If
                 End If
@@ -415,7 +415,7 @@ Nothing
         End If
 
         Dim ModifiedRowsCount As Integer = 0
-        Dim ModifiedRowsCount1 As Integer = 0
+        Dim ModifiedRowsCount_Podmiana As Integer = 0
         ' Tworzenie tabeli tymczasowej w pamięci dla Mapowanie
         Dim dtMapowanie As New DataTable()
         dtMapowanie.Columns.Add("ID", GetType(Integer))
@@ -446,18 +446,18 @@ Nothing
         ' "Initial Catalog=" in exactly that case, since InStr compares binary here. If it is
         ' missing, InStr returns 0 and Mid throws ArgumentException. For example, "...;Initial
         ' Catalog=BIURO;User ID=..." gives "BIURO".
-        Dim connectionString As String = Mid(JK_Bibliotekax_4.Module_JK_Tabele.Connection_Baza.ConnectionString, InStr(JK_Bibliotekax_4.Module_JK_Tabele.Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
-        connectionString = connectionString.Split(";"c)(0)
+        Dim nazwaBazy As String = Mid(JK_Bibliotekax_4.Module_JK_Tabele.Connection_Baza.ConnectionString, InStr(JK_Bibliotekax_4.Module_JK_Tabele.Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
+        nazwaBazy = nazwaBazy.Split(";"c)(0)
 
         ' Server, credentials and timeout come from the module settings, not from the open
         ' connection string. The command timeout value also serves as the connection timeout.
-        Dim fullconn As String = "Data Source=" & JK_Bibliotekax_4.Module_JK_Tabele._Serwer & ";" &
-                                 "Initial Catalog=" & connectionString & ";" &
+        Dim connectionString As String = "Data Source=" & JK_Bibliotekax_4.Module_JK_Tabele._Serwer & ";" &
+                                 "Initial Catalog=" & nazwaBazy & ";" &
                                   If(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & JK_Bibliotekax_4.Module_JK_Tabele._Serwer_User & ";password=" & JK_Bibliotekax_4.Module_JK_Tabele._Serwer_Haslo) & ";" &
                                  "Connection Timeout=" & JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
 
         ' Otwarcie połączenia i transakcja
-        Using konn As New SqlClient.SqlConnection(fullconn)
+        Using konn As New SqlClient.SqlConnection(connectionString)
             konn.Open()
             Using transaction As SqlClient.SqlTransaction = konn.BeginTransaction()
 
@@ -472,7 +472,7 @@ Nothing
                         ' Inside the external transaction, every 50000-row batch commits or rolls
                         ' back together with the update below.
                         bulkCopy.BatchSize = 50000
-                        bulkCopy.BulkCopyTimeout = CType(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout, Integer)
+                        bulkCopy.BulkCopyTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
 
                         ' Mapowanie kolumn
                         bulkCopy.ColumnMappings.Add("ID", "ID")
@@ -489,7 +489,7 @@ Nothing
                     SET t.Mapowanie = tmp.Mapowanie
                     FROM dbo.JK_JPK_KR_PlanKont t
                     INNER JOIN #TempMapowanie tmp ON t.ID = tmp.ID;", konn, transaction)
-                    updateCommand.CommandTimeout = CInt(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout)
+                    updateCommand.CommandTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
                     ' Counts rows changed in JK_JPK_KR_PlanKont, for the closing message.
                     ModifiedRowsCount = updateCommand.ExecuteNonQuery()
 
@@ -524,13 +524,13 @@ Nothing
 
         ' The second phase runs in its own transaction, so a failure here does not undo the ID
         ' mappings committed above.
-        Using konn As New SqlClient.SqlConnection(fullconn)
+        Using konn As New SqlClient.SqlConnection(connectionString)
             konn.Open()
             Using transaction As SqlClient.SqlTransaction = konn.BeginTransaction()
 
                 Try
                     ' Tworzenie tabeli tymczasowej
-                    Dim createTempTableCommandTemplate As String = "
+                    Dim createTempTableCommandText As String = "
                     CREATE TABLE #TempPodmiana (
                         StaraWartosc NVARCHAR(100) NOT NULL,
                         NowaWartosc NVARCHAR(100) NOT NULL,
@@ -539,15 +539,14 @@ Nothing
                     ' StaraWartosc is the primary key, so one old account number listed on two
                     ' rows makes the bulk copy fail and rolls back all renumbering. A value longer
                     ' than 100 characters fails the same way.
-                    Dim createTempTableCommandText = createTempTableCommandTemplate
-                    Using createTempTableCommand1 As New SqlClient.SqlCommand(createTempTableCommandText, konn, transaction)
-                        createTempTableCommand1.ExecuteNonQuery()
+                    Using createTempTableCommand As New SqlClient.SqlCommand(createTempTableCommandText, konn, transaction)
+                        createTempTableCommand.ExecuteNonQuery()
                     End Using
                     ' Wstawianie danych przy użyciu SqlBulkCopy
                     Using bulkCopy As New SqlClient.SqlBulkCopy(konn, SqlClient.SqlBulkCopyOptions.Default, transaction)
                         bulkCopy.DestinationTableName = "#TempPodmiana"
                         bulkCopy.BatchSize = 50000
-                        bulkCopy.BulkCopyTimeout = CType(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout, Integer)
+                        bulkCopy.BulkCopyTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
 
                         ' Mapowanie kolumn
                         bulkCopy.ColumnMappings.Add("StaraWartosc", "StaraWartosc")
@@ -568,40 +567,40 @@ Nothing
                     ' reads values as they were before that statement, so a chain A to B, B to C
                     ' moves each row one step only.
                     Using updateCommand As New SqlClient.SqlCommand(updateCommandText, konn, transaction)
-                        updateCommand.CommandTimeout = CInt(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout)
+                        updateCommand.CommandTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
                         ' Only JK_JPK_KR_PlanKont changes are counted in the summary.
-                        ModifiedRowsCount1 = updateCommand.ExecuteNonQuery()
+                        ModifiedRowsCount_Podmiana = updateCommand.ExecuteNonQuery()
                     End Using
                     ' Wykonanie zapytania UPDATE dla dbo.JK_JPK_KR_OiS
-                    Dim updateCommand1Text As String = "
+                    Dim updateCommand_OiS_Text As String = "
                     UPDATE t
                     SET t.Numer_konta = tmp.NowaWartosc
                     FROM dbo.JK_JPK_KR_OiS t
                     INNER JOIN #TempPodmiana tmp ON t.Numer_konta = tmp.StaraWartosc;"
-                    Using updateCommand1 As New SqlClient.SqlCommand(updateCommand1Text, konn, transaction)
-                        updateCommand1.CommandTimeout = CInt(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout)
-                        updateCommand1.ExecuteNonQuery()
+                    Using updateCommand_OiS As New SqlClient.SqlCommand(updateCommand_OiS_Text, konn, transaction)
+                        updateCommand_OiS.CommandTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
+                        updateCommand_OiS.ExecuteNonQuery()
                     End Using
                     ' Wykonanie zapytania UPDATE dla dbo.JK_JPK_KR_ZK
-                    Dim updateCommand2Text As String = "
+                    Dim updateCommand_ZK_Winien_Text As String = "
                     UPDATE t
                     SET t.KodKontaWinien = tmp.NowaWartosc
                     FROM dbo.JK_JPK_KR_ZK t
                     INNER JOIN #TempPodmiana tmp ON t.KodKontaWinien = tmp.StaraWartosc;"
-                    Using updateCommand2 As New SqlClient.SqlCommand(updateCommand2Text, konn, transaction)
-                        updateCommand2.CommandTimeout = CInt(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout)
-                        updateCommand2.ExecuteNonQuery()
+                    Using updateCommand_ZK_Winien As New SqlClient.SqlCommand(updateCommand_ZK_Winien_Text, konn, transaction)
+                        updateCommand_ZK_Winien.CommandTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
+                        updateCommand_ZK_Winien.ExecuteNonQuery()
 
                     End Using
                     ' Wykonanie zapytania UPDATE dla dbo.JK_JPK_KR_ZK
-                    Dim updateCommand3Text As String = "
+                    Dim updateCommand_ZK_Ma_Text As String = "
                     UPDATE t
                     SET t.KodKontaMa = tmp.NowaWartosc
                     FROM dbo.JK_JPK_KR_ZK t
                     INNER JOIN #TempPodmiana tmp ON t.KodKontaMa = tmp.StaraWartosc;"
-                    Using updateCommand3 As New SqlClient.SqlCommand(updateCommand3Text, konn, transaction)
-                        updateCommand3.CommandTimeout = CInt(JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout)
-                        updateCommand3.ExecuteNonQuery()
+                    Using updateCommand_ZK_Ma As New SqlClient.SqlCommand(updateCommand_ZK_Ma_Text, konn, transaction)
+                        updateCommand_ZK_Ma.CommandTimeout = JK_Bibliotekax_4.Module_JK_Tabele._Serwer_SQL_CommandTimeout
+                        updateCommand_ZK_Ma.ExecuteNonQuery()
 
                     End Using
 
@@ -640,7 +639,7 @@ Nothing
                    JK_Bibliotekax_4.JK_Funkcje_Graficzne._Ikona.Informacja,
                    "",
                    "|Zakończono mapowanie planu kont." & If(ModifiedRowsCount > 0, "||Po ID podmiotu zmapowano " & ModifiedRowsCount & " kont.", "") &
-                                                                If(ModifiedRowsCount1 > 0, "||Zmieniono " & ModifiedRowsCount1 & " numerów kont poprzez podstawienie kodu podmiotu.", ""),
+                                                                If(ModifiedRowsCount_Podmiana > 0, "||Zmieniono " & ModifiedRowsCount_Podmiana & " numerów kont poprzez podstawienie kodu podmiotu.", ""),
                    "", JK_Bibliotekax_4.JK_Funkcje_Graficzne._Button_Ikona.OK,
                    "", JK_Bibliotekax_4.JK_Funkcje_Graficzne._Button_Ikona.Brak,
                    True, -1, DialogResult.OK, -1,
@@ -764,7 +763,7 @@ Nothing
 
     ''' <summary>
     ''' Deletes by Mapowania_ID of the rows checked in the grid. The button's state follows the
-    ''' check marks, as set up in Form1_Shown.
+    ''' check marks, as set up in Form5_Shown.
     ''' </summary>
     Private Sub Button_UsunMapowanieZaznaczone_Click(sender As Object, e As EventArgs) Handles Button_UsunMapowanieZaznaczone.Click
         Dim Zaznaczone = JKDGV_Slownik_Plik.Oddaj_Zaznaczone_Wiersze("Mapowania_ID")
@@ -919,16 +918,16 @@ Nothing
         ' 3 - kontrakht pracownik i wspólnik
         ' 1 - kontrahent 
         ' 5 - Biuro
-        Dim TypKonto As Integer = 1
+        Dim TypPodmiotu As Integer = 1
 
         Select Case ComboBox_Typ_Slownika.Text
             Case "Kontrahenci"
-                TypKonto = 1
+                TypPodmiotu = 1
             Case "Pracownicy i wspólnicy"
-                TypKonto = 3
+                TypPodmiotu = 3
         End Select
 
-        Dim ZastapAutomaytczne As Boolean = False
+        Dim ZastapAutomatyczne As Boolean = False
 
         ' Button 3 deletes every non-manual mapping of this type (Mapowania_Typ > -1, which
         ' includes 0) before searching. Button 1 lets the proposals overwrite non-manual mappings.
@@ -950,27 +949,27 @@ Nothing
             Case JK_Bibliotekax_4.Module_Komunikat.JK_Komunikat_DialogResult_Enum.Button_3_Clicked
                 JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie("Delete from dbo.JK_JPK_KR_Slownik_Mapowania where Mapowania_Slownik = '" & ComboBox_Typ_Slownika.Text & "' and Mapowania_Typ > -1 ", False, 0)
             Case JK_Bibliotekax_4.Module_Komunikat.JK_Komunikat_DialogResult_Enum.Button_1_Clicked
-                ZastapAutomaytczne = True
+                ZastapAutomatyczne = True
         End Select
 
         ' Each proposal row must provide Numer_konta, Pod_Kod, Pod_PodId and TotalWaga.
-        Dim TestPropozycji As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader("select * from dbo.JK_PobierzPropozycjeKontrahenta(''," & TypKonto & ",1)", False, 0)
+        Dim Propozycje As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader("select * from dbo.JK_PobierzPropozycjeKontrahenta(''," & TypPodmiotu & ",1)", False, 0)
 
-        If TestPropozycji.Rows.Count > 0 Then
+        If Propozycje.Rows.Count > 0 Then
 
-            For Each pos As DataRow In TestPropozycji.Rows
-                Dim ISskasowane = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select("Mapowania_Typ", "dbo.JK_JPK_KR_Slownik_Mapowania", "Mapowania_Slownik = '" & ComboBox_Typ_Slownika.Text & "' and Mapowania_Konto = '" & CStr(pos("Numer_konta") & "").Replace("'", "''") & "'", "", False, 0)
+            For Each pos As DataRow In Propozycje.Rows
+                Dim IstniejaceMapowanie = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_Select("Mapowania_Typ", "dbo.JK_JPK_KR_Slownik_Mapowania", "Mapowania_Slownik = '" & ComboBox_Typ_Slownika.Text & "' and Mapowania_Konto = '" & CStr(pos("Numer_konta") & "").Replace("'", "''") & "'", "", False, 0)
                 ' With no mapping yet, the weight is stored as Mapowania_Typ, so a positive weight
                 ' shows as "automatyczne: N". The stored value follows the radio button at this
                 ' moment: the code, or "ID: " plus Pod_PodId.
-                If ISskasowane.Rows.Count = 0 Then
+                If IstniejaceMapowanie.Rows.Count = 0 Then
                     JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie("Insert InTo dbo.JK_JPK_KR_Slownik_Mapowania (Mapowania_Slownik, Mapowania_Konto, Mapowania_Wartosc, Mapowania_Typ) values ('" & ComboBox_Typ_Slownika.Text & "', '" &
                                                                            CStr(pos("Numer_konta") & "").Replace("'", "''") & "', '" &
                                                                            CStr(If(RB_AktualizujKonta.Checked, pos("Pod_Kod"), "ID: " & pos("Pod_PodId")) & "").Replace("'", "''") &
                                                                              "'," & pos("TotalWaga") &
                                                                              ")", False, 0)
 
-                ElseIf ISskasowane.Rows(0)("Mapowania_Typ") > -1 And ZastapAutomaytczne Then
+                ElseIf IstniejaceMapowanie.Rows(0)("Mapowania_Typ") > -1 And ZastapAutomatyczne Then
                     ' The repeated "Mapowania_Typ > -1" in the WHERE keeps manual mappings out of
                     ' the update on the server side too.
                     JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie("Update dbo.JK_JPK_KR_Slownik_Mapowania SET Mapowania_Typ = " & pos("TotalWaga") &
@@ -1006,30 +1005,30 @@ Nothing
     Private Sub DGV_Slownik_Plik_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Slownik_Plik.CellDoubleClick
         If e.RowIndex < 0 Then Exit Sub
 
-        Dim czyKomorkaMapowania As DataGridViewCell = DGV_Slownik_Plik.Rows(e.RowIndex).Cells("Mapowania_Typ")
-        If czyKomorkaMapowania.ColumnIndex = e.ColumnIndex Then
+        Dim komorkaMapowania As DataGridViewCell = DGV_Slownik_Plik.Rows(e.RowIndex).Cells("Mapowania_Typ")
+        If komorkaMapowania.ColumnIndex = e.ColumnIndex Then
             ' InStr is case-sensitive here, and the column text starts with lower-case
             ' "automatyczne".
-            If InStr(CStr(czyKomorkaMapowania.Value & ""), "auto") > 0 Then
+            If InStr(CStr(komorkaMapowania.Value & ""), "auto") > 0 Then
 
                 ' Wywołanie szczegółów auto-mapowania
-                Dim TypKontrahentaWynikACZ As Integer = 1
+                Dim TypPodmiotu As Integer = 1
                 ' The lower-case "kontrahenci" never equals the combo item under Option Compare
                 ' Binary; the starting value 1 gives the same type.
                 Select Case ComboBox_Typ_Slownika.Text
                     Case "kontrahenci"
-                        TypKontrahentaWynikACZ = 1
+                        TypPodmiotu = 1
                     Case "Pracownicy i wspólnicy"
-                        TypKontrahentaWynikACZ = 3
+                        TypPodmiotu = 3
                 End Select
 
-                Dim TestPropozycji As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader("select * from dbo.JK_PobierzPropozycjeKontrahenta('" & CStr(DGV_Slownik_Plik.Rows(e.RowIndex).Cells("Numer_Konta").Value & "").Replace("'", "''") &
-                               "'," & TypKontrahentaWynikACZ & ",0)", False, 0)
+                Dim Propozycje As DataTable = JK_Bibliotekax_4.Module_JK_Tabele.Tabela_WykonajPolecenie_ExecuteReader("select * from dbo.JK_PobierzPropozycjeKontrahenta('" & CStr(DGV_Slownik_Plik.Rows(e.RowIndex).Cells("Numer_Konta").Value & "").Replace("'", "''") &
+                               "'," & TypPodmiotu & ",0)", False, 0)
 
-                If TestPropozycji.Rows.Count > 0 Then
+                If Propozycje.Rows.Count > 0 Then
 
                     Dim msg As New List(Of String)
-                    For Each wiersz As DataRow In TestPropozycji.Rows
+                    For Each wiersz As DataRow In Propozycje.Rows
                         ' "##0" rounds the weight to a whole number.
                         msg.Add("waga dopasowania: " &
                                 Format(wiersz("TotalWaga"), "##0") & "|     [" &
@@ -1066,10 +1065,10 @@ Nothing
     ''' </summary>
     Private Sub DGV_Slownik_Plik_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Slownik_Plik.CellMouseEnter
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
-            Dim czyKomorkaMapowania As DataGridViewCell = DGV_Slownik_Plik.Rows(e.RowIndex).Cells(e.ColumnIndex)
-            If czyKomorkaMapowania.Value IsNot Nothing AndAlso czyKomorkaMapowania.Value.ToString().ToLower().Contains("auto") Then
+            Dim komorka As DataGridViewCell = DGV_Slownik_Plik.Rows(e.RowIndex).Cells(e.ColumnIndex)
+            If komorka.Value IsNot Nothing AndAlso komorka.Value.ToString().ToLower().Contains("auto") Then
                 DGV_Slownik_Plik.Cursor = Cursors.Hand
-                czyKomorkaMapowania.ToolTipText = "Kliknij 2 x aby zobaczyć szczegóły."
+                komorka.ToolTipText = "Kliknij 2 x aby zobaczyć szczegóły."
             End If
         End If
     End Sub
