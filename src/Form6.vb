@@ -10,7 +10,7 @@ Public Class Form6
     Private Lista_Kolumn_PlanKont As New JKDGV_Class.Kolumny_Class
     Private Lista_Kolumn_Mapowania As New JKDGV_Class.Kolumny_Class
 
-    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form6_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SS_Dolny.Visible = False
         DGV_PlanKont.Visible = False
 
@@ -95,7 +95,7 @@ Public Class Form6
     ''' Both grids stay hidden while their data loads. DoEvents lets the status text and the
     ''' visibility changes paint before each load blocks the UI thread.
     ''' </summary>
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub Form6_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Me.Refresh()
         DGV_PlanKont.Visible = False
         DGV_Mapowania.Visible = False
@@ -223,13 +223,13 @@ Public Class Form6
         End If
     End Sub
 
-    Private Sub DGV_Slownik_Plik_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellDoubleClick
+    Private Sub DGV_PlanKont_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellDoubleClick
     End Sub
-    Private Sub DGV_Slownik_Plik_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellMouseEnter
+    Private Sub DGV_PlanKont_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellMouseEnter
 
     End Sub
 
-    Private Sub DGV_Slownik_Plik_CellMouseLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellMouseLeave
+    Private Sub DGV_PlanKont_CellMouseLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_PlanKont.CellMouseLeave
 
     End Sub
 
