@@ -24,7 +24,7 @@ Partial Class Form2
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form2))
-        Me.Button_Slownik = New System.Windows.Forms.Button()
+        Me.Button_Zapisz = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TextBox_NumerKonta_Old = New System.Windows.Forms.TextBox()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
@@ -74,21 +74,21 @@ Partial Class Form2
         '
         Me._Form_Opcje.Location = New System.Drawing.Point(154, 189)
         '
-        'Button_Slownik
+        'Button_Zapisz
         '
-        Me.Button_Slownik.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button_Slownik.BackgroundImage = CType(resources.GetObject("Button_Slownik.BackgroundImage"), System.Drawing.Image)
-        Me.Button_Slownik.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.Button_Slownik.FlatAppearance.BorderColor = System.Drawing.Color.Blue
-        Me.Button_Slownik.Image = CType(resources.GetObject("Button_Slownik.Image"), System.Drawing.Image)
-        Me.Button_Slownik.Location = New System.Drawing.Point(351, 585)
-        Me.Button_Slownik.Name = "Button_Slownik"
-        Me.Button_Slownik.Size = New System.Drawing.Size(189, 47)
-        Me.Button_Slownik.TabIndex = 110
-        Me.Button_Slownik.Text = "Zapisz - dokonaj zmian"
-        Me.Button_Slownik.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.Button_Slownik.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
-        Me.Button_Slownik.UseVisualStyleBackColor = True
+        Me.Button_Zapisz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Button_Zapisz.BackgroundImage = CType(resources.GetObject("Button_Zapisz.BackgroundImage"), System.Drawing.Image)
+        Me.Button_Zapisz.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.Button_Zapisz.FlatAppearance.BorderColor = System.Drawing.Color.Blue
+        Me.Button_Zapisz.Image = CType(resources.GetObject("Button_Zapisz.Image"), System.Drawing.Image)
+        Me.Button_Zapisz.Location = New System.Drawing.Point(351, 585)
+        Me.Button_Zapisz.Name = "Button_Zapisz"
+        Me.Button_Zapisz.Size = New System.Drawing.Size(189, 47)
+        Me.Button_Zapisz.TabIndex = 110
+        Me.Button_Zapisz.Text = "Zapisz - dokonaj zmian"
+        Me.Button_Zapisz.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.Button_Zapisz.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+        Me.Button_Zapisz.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -643,11 +643,11 @@ Partial Class Form2
         Me.ClientSize = New System.Drawing.Size(552, 644)
         Me.Controls.Add(Me.GroupBox3)
         Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.Button_Slownik)
+        Me.Controls.Add(Me.Button_Zapisz)
         Me.MinimumSize = New System.Drawing.Size(558, 650)
         Me.Name = "Form2"
         Me.Text = "Form2"
-        Me.Controls.SetChildIndex(Me.Button_Slownik, 0)
+        Me.Controls.SetChildIndex(Me.Button_Zapisz, 0)
         Me.Controls.SetChildIndex(Me.GroupBox1, 0)
         Me.Controls.SetChildIndex(Me.GroupBox3, 0)
         Me.GroupBox1.ResumeLayout(False)
@@ -658,7 +658,7 @@ Partial Class Form2
         Me.ResumeLayout(False)
 
     End Sub
-    Public WithEvents Button_Slownik As System.Windows.Forms.Button
+    Public WithEvents Button_Zapisz As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents TextBox_NumerKonta_Old As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox

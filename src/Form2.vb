@@ -196,7 +196,7 @@ Public Class Form2
         TextBox_Nowa_Nazwa_Konta.Text = TextBox_Obecna_Nazwa_Konta.Text.Trim
     End Sub
 
-    Private Sub Button_Slownik_Click(sender As Object, e As EventArgs) Handles Button_Slownik.Click
+    Private Sub Button_Zapisz_Click(sender As Object, e As EventArgs) Handles Button_Zapisz.Click
         ' The dialog only closes with OK. The edited values stay in the controls for whoever
         ' opened it.
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

@@ -122,7 +122,7 @@ Public Class Popraw_Tests
                   f.CheckBox_SubKonta.Checked = True
                   f.CheckBox_OiS.Checked = True
                   f.CheckBox_ZK.Checked = True
-                  f.Button_Slownik.PerformClick()
+                  f.Button_Zapisz.PerformClick()
               End Sub)
         Zadanie.Wait()
         Assert.Equal("Usługi obce", Konto("Nazwa_konta", "402"))
