@@ -26,7 +26,7 @@ Public Module Dzienniki
                     View = New DataView(Dzienniki_Dt)
 
                     My.Application.DoEvents()
-                    Dim Czy_istnieje_dziennik As Boolean = False
+                    Dim Czy_rozny_dziennik As Boolean = False
                     'Sortowanie dziennikow po TAG
                     Dim dictionary_List_Dzienniki As New Dictionary(Of String, JK_Bibliotekax_4.JK_Struktury.JK_JPK_KR_Class.Dziennik_Class)
                     Dim Dziennik As New JK_Bibliotekax_4.JK_Struktury.JK_JPK_KR_Class.Dziennik_Class
@@ -94,15 +94,15 @@ Public Module Dzienniki
                                 ' The flag turns True when the symbol or the name differs from the
                                 ' matching journal of the period. It is computed before the
                                 ' appends, so only the file value is compared.
-                                Czy_istnieje_dziennik = False
+                                Czy_rozny_dziennik = False
                                 If View.Count > 0 Then
-                                    Czy_istnieje_dziennik = IIf(Czy_istnieje_dziennik = True, True, IIf(MyRow("Symbol_dziennika").ToString.ToUpper = View(0)("Dzi_Symbol").ToString.ToUpper, False, True))
+                                    Czy_rozny_dziennik = IIf(Czy_rozny_dziennik = True, True, IIf(MyRow("Symbol_dziennika").ToString.ToUpper = View(0)("Dzi_Symbol").ToString.ToUpper, False, True))
                                     ' A matched cell becomes "file value" + new line + "period
                                     ' value"; Odswiez_Dzienniki relies on that second line.
                                     MyRow("Symbol_dziennika") &= vbNewLine & View(0)("Dzi_Symbol")
-                                    Czy_istnieje_dziennik = IIf(Czy_istnieje_dziennik = True, True, IIf(MyRow("Nazwa_dziennika").ToString.ToUpper = View(0)("Dzi_Nazwa").ToString.ToUpper, False, True))
+                                    Czy_rozny_dziennik = IIf(Czy_rozny_dziennik = True, True, IIf(MyRow("Nazwa_dziennika").ToString.ToUpper = View(0)("Dzi_Nazwa").ToString.ToUpper, False, True))
                                     MyRow("Nazwa_dziennika") &= vbNewLine & View(0)("Dzi_Nazwa")
-                                    If Czy_istnieje_dziennik Then
+                                    If Czy_rozny_dziennik Then
                                         'Żadnej akcji
                                     Else
                                     End If
@@ -160,36 +160,36 @@ Public Module Dzienniki
     ''' when it does.
     ''' </summary>
     Public Sub Odswiez_Dzienniki()
-        Dim Liczba_Wierszy As Integer = 0
+        Dim Status As Integer = 0
         Dim Content() As String
         ' The grid's DataSource must be a DataTable, or the cast throws.
         For Each My_Row As DataRow In CType(Form1.DGV_Dzienniki.DataSource, DataTable).Rows
-            Liczba_Wierszy = 0
+            Status = 0
             Content = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(My_Row("Nazwa_dziennika").ToString, vbNewLine, StringSplitOptions.None)
             ' A name whose first line is over 50 characters gives level 2. A symbol over 20
             ' characters does the same.
             If Content(0).Trim.Length > 50 Then
-                Liczba_Wierszy = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(2, Liczba_Wierszy)
+                Status = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(2, Status)
             ElseIf Content.Length > 1 Then
                 ' A second line means a matching journal was found, so the level drops to 0.
-                Liczba_Wierszy = 0
+                Status = 0
             Else
-                Liczba_Wierszy = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(1, Liczba_Wierszy)
+                Status = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(1, Status)
             End If
-            If Liczba_Wierszy < 2 Then
+            If Status < 2 Then
                 Content = JK_Bibliotekax_4.Module_JK_Funkcje.JK_Split(My_Row("Symbol_dziennika").ToString, vbNewLine, StringSplitOptions.None)
                 If Content(0).Trim.Length > 20 Then
-                    Liczba_Wierszy = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(2, Liczba_Wierszy)
+                    Status = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(2, Status)
                 ElseIf Content.Length > 1 Then
-                    Liczba_Wierszy = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(0, Liczba_Wierszy)
+                    Status = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(0, Status)
                 Else
-                    Liczba_Wierszy = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(1, Liczba_Wierszy)
+                    Status = JK_Bibliotekax_4.Module_JK_Funkcje.JK_MAX(1, Status)
                 End If
             End If
-            If Liczba_Wierszy = 2 Then
+            If Status = 2 Then
                 Dim myarray(Module_OPT.pImageByteArray_Uwaga.Length - 1) As Byte
                 myarray = Module_OPT.pImageByteArray_Uwaga
-            ElseIf Liczba_Wierszy = 1 Then
+            ElseIf Status = 1 Then
                 Dim myarray(Module_OPT.pImageByteArray_Dzwonek.Length - 1) As Byte
                 myarray = Module_OPT.pImageByteArray_Dzwonek
             Else

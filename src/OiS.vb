@@ -19,7 +19,7 @@ Module OiS
             Dim lp As Integer
 
             Dim ZOiSy_Dictionary As Dictionary(Of String, JK_Struktury.JK_JPK_KR_Class.ZOiS)
-            Dim NewRow_1 As DataRow
+            Dim NowyWiersz As DataRow
             Dim DataTable_Konta As DataTable
             Dim DataTable_JK_JPK_KR_OiS As DataTable
 
@@ -42,7 +42,6 @@ Module OiS
                     DataTable_Konta = Tabela_Select("Acc_Numer, Acc_Nazwa, Acc_Rozrachunkowe, Acc_Slownik, Acc_TypKonta", "cdn.Konta", " Acc_OObId = " & Form1.ComboBox_OkresObrachunkowy.SelectedValue, "", False, 0)
                     My.Application.DoEvents()
 
-                    Dim Ukryc_Syntetyczne As Boolean = False
                     ZOiSy_Dictionary = New Dictionary(Of String, JK_Struktury.JK_JPK_KR_Class.ZOiS)
                     ZOiS_Kwoty = Nothing
                     For Each ZOiS_Kwoty In JK_JPK_KR.ZOiSy
@@ -67,17 +66,17 @@ Module OiS
                     Dim Ilosc_Wierszy As Integer = ZOiSy_Dictionary.Count
                     lp = 0
 
-                    Dim Connection_String_1 As String = ""
+                    Dim Connection_String As String = ""
                     Dim strbaza As String = ""
 
                     ' This takes the database name from the existing connection. InStr returns 0
                     ' when "Initial Catalog=" is missing, and Mid then throws.
                     strbaza = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
                     strbaza = strbaza.Split(";")(0)
-                    Connection_String_1 = "Data Source=" & _Serwer & ";Initial Catalog=" & strbaza & ";" & IIf(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" & _Serwer_Haslo).ToString & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+                    Connection_String = "Data Source=" & _Serwer & ";Initial Catalog=" & strbaza & ";" & IIf(_Serwer_Integrated_Security = True, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" & _Serwer_Haslo).ToString & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
 
-                    Using SqlConnection_KR_ZOiS As New SqlConnection(Connection_String_1)
+                    Using SqlConnection_KR_ZOiS As New SqlConnection(Connection_String)
                         SqlConnection_KR_ZOiS.Open()
                         Dim SqlCommand_KR_ZOiS As SqlCommand = New SqlCommand("", SqlConnection_KR_ZOiS)
 
@@ -92,41 +91,41 @@ Module OiS
 
                                 ZOiS_Kwoty = entry.Value
 
-                                NewRow_1 = DataTable_JK_JPK_KR_OiS.NewRow
+                                NowyWiersz = DataTable_JK_JPK_KR_OiS.NewRow
                                 lp = lp + 1
 
-                                NewRow_1("Lp") = lp
+                                NowyWiersz("Lp") = lp
                                 Form1.TSL_Status.Text = "Wczytuję OiS " & lp & " z " & Ilosc_Wierszy
 
-                                NewRow_1("Numer_konta") = ZOiS_Kwoty.KodKonta & ""
+                                NowyWiersz("Numer_konta") = ZOiS_Kwoty.KodKonta & ""
 
-                                NewRow_1("Nazwa_konta") = ZOiS_Kwoty.OpisKonta
-                                NewRow_1("BilansOtwarciaWinien") = ZOiS_Kwoty.BilansOtwarciaWinien
-                                NewRow_1("BilansOtwarciaMa") = ZOiS_Kwoty.BilansOtwarciaMa
+                                NowyWiersz("Nazwa_konta") = ZOiS_Kwoty.OpisKonta
+                                NowyWiersz("BilansOtwarciaWinien") = ZOiS_Kwoty.BilansOtwarciaWinien
+                                NowyWiersz("BilansOtwarciaMa") = ZOiS_Kwoty.BilansOtwarciaMa
 
-                                NewRow_1("ObrotyWinien") = ZOiS_Kwoty.ObrotyWinien
-                                NewRow_1("ObrotyMa") = ZOiS_Kwoty.ObrotyMa
+                                NowyWiersz("ObrotyWinien") = ZOiS_Kwoty.ObrotyWinien
+                                NowyWiersz("ObrotyMa") = ZOiS_Kwoty.ObrotyMa
 
-                                NewRow_1("ObrotyWinienNarastajaco") = ZOiS_Kwoty.ObrotyWinienNarast
-                                NewRow_1("ObrotyMaNarastajaco") = ZOiS_Kwoty.ObrotyMaNarast
+                                NowyWiersz("ObrotyWinienNarastajaco") = ZOiS_Kwoty.ObrotyWinienNarast
+                                NowyWiersz("ObrotyMaNarastajaco") = ZOiS_Kwoty.ObrotyMaNarast
 
-                                NewRow_1("SaldoWinien") = ZOiS_Kwoty.SaldoWinien
-                                NewRow_1("SaldoMa") = ZOiS_Kwoty.SaldoMa
+                                NowyWiersz("SaldoWinien") = ZOiS_Kwoty.SaldoWinien
+                                NowyWiersz("SaldoMa") = ZOiS_Kwoty.SaldoMa
 
                                 strSQL_Full.Append(vbNewLine & "INSERT INTO dbo.JK_JPK_KR_OiS (  Lp, Numer_konta, Nazwa_konta, BilansOtwarciaWinien, BilansOtwarciaMa, ObrotyWinien, ObrotyMa, ObrotyWinienNarastajaco, ObrotyMaNarastajaco, SaldoWinien, SaldoMa) ")
                                 ' Text values have single quotes doubled. Amounts are formatted in
                                 ' the current culture and a comma becomes a dot, so 1234,56 is
                                 ' sent as 1234.56.
-                                strSQL_Full.Append(" VALUES(  '" & NewRow_1("Lp") & "'," & "'" & NewRow_1("Numer_konta").ToString.Replace("'", "''") & "'," &
-                                                   "'" & NewRow_1("Nazwa_konta").ToString.Replace("'", "''") & "'," &
-                                                   NewRow_1("BilansOtwarciaWinien").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("BilansOtwarciaMa").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("ObrotyWinien").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("ObrotyMa").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("ObrotyWinienNarastajaco").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("ObrotyMaNarastajaco").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("SaldoWinien").ToString.Replace(",", ".") & "," &
-                                                   NewRow_1("SaldoMa").ToString.Replace(",", ".") &
+                                strSQL_Full.Append(" VALUES(  '" & NowyWiersz("Lp") & "'," & "'" & NowyWiersz("Numer_konta").ToString.Replace("'", "''") & "'," &
+                                                   "'" & NowyWiersz("Nazwa_konta").ToString.Replace("'", "''") & "'," &
+                                                   NowyWiersz("BilansOtwarciaWinien").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("BilansOtwarciaMa").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("ObrotyWinien").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("ObrotyMa").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("ObrotyWinienNarastajaco").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("ObrotyMaNarastajaco").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("SaldoWinien").ToString.Replace(",", ".") & "," &
+                                                   NowyWiersz("SaldoMa").ToString.Replace(",", ".") &
                                                    " )")
 
                                 strSQL_Licznik += 1
@@ -205,38 +204,38 @@ Module OiS
     ''' Odswiez_OiS
     ''' </summary>
     Public Sub Odswiez_OiS()
-        Dim Ilosc_Nazwa As Integer = 0
+        Dim Status As Integer = 0
         Dim lines() As String
         ' DataSource must be a DataTable, or DirectCast throws.
         Dim Tabela_OiS As DataTable = DirectCast(Form1.DGV_OiS.DataSource, DataTable)
         Dim Obrazek() As Byte
 
         For Each row As DataRow In Tabela_OiS.Rows
-            Ilosc_Nazwa = 0
+            Status = 0
             ' Nazwa_konta may hold two names separated by a newline when an account appears twice.
             lines = JK_Split(row.Item("Nazwa_konta").ToString, vbNewLine, StringSplitOptions.None)
             ' The value is 2 when both names differ and the second is non-empty, and 1 when they
             ' differ only because the second is blank. Case and surrounding spaces are ignored.
             If lines.Length > 1 Then
                 If lines(0).Trim.ToUpper <> lines(1).Trim.ToUpper And lines(1).Trim <> "" Then
-                    Ilosc_Nazwa = 2
+                    Status = 2
                 ElseIf lines(0).Trim.ToUpper <> lines(1).Trim.ToUpper And lines(1).Trim = "" Then
-                    Ilosc_Nazwa = 1
+                    Status = 1
                 Else
-                    Ilosc_Nazwa = 0
+                    Status = 0
                 End If
             Else
                 If lines(0).Trim.ToUpper <> "" Then
-                    Ilosc_Nazwa = CInt(JK_MAX(1, Ilosc_Nazwa))
+                    Status = CInt(JK_MAX(1, Status))
                 Else
-                    Ilosc_Nazwa = CInt(JK_MAX(0, Ilosc_Nazwa))
+                    Status = CInt(JK_MAX(0, Status))
                 End If
             End If
 
-            If Ilosc_Nazwa = 2 Then
+            If Status = 2 Then
                 ReDim Obrazek(pImageByteArray_Uwaga.Length - 1)
                 Obrazek = pImageByteArray_Uwaga
-            ElseIf Ilosc_Nazwa = 1 Then
+            ElseIf Status = 1 Then
                 ReDim Obrazek(pImageByteArray_Dzwonek.Length - 1)
                 Obrazek = pImageByteArray_Dzwonek
             Else

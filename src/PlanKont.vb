@@ -47,7 +47,7 @@ Public Module PlanKont
 
                     My.Application.DoEvents()
 
-                    Dim IleTranzakcji As Integer = D_ZOiS.Count
+                    Dim IleKont As Integer = D_ZOiS.Count
                     Dim Licznik As Integer = 0
 
                     Dim Baza As String = ""
@@ -76,7 +76,7 @@ Public Module PlanKont
                                 Licznik += 1
                                 RowPK("Lp") = Licznik
 
-                                Form1.TSL_Status.Text = "Wczytuję konto " & Licznik & " z " & IleTranzakcji
+                                Form1.TSL_Status.Text = "Wczytuję konto " & Licznik & " z " & IleKont
 
                                 RowPK("Numer_konta") = ZOiS_Temp.KodKonta
                                 RowPK("Nazwa_konta") = ZOiS_Temp.OpisKonta
@@ -236,7 +236,7 @@ Public Module PlanKont
 
         Dim Status As Integer = 0
 
-        Dim Dzielik() As String
+        Dim Czesci() As String
 
         Dim TPK As DataRow
 
@@ -247,35 +247,35 @@ Public Module PlanKont
 
         For Each TPK In DT_PlanKont.Rows
             Status = 0
-            Dzielik = JK_Split(TPK("Nazwa_konta").ToString, vbNewLine, StringSplitOptions.None)
+            Czesci = JK_Split(TPK("Nazwa_konta").ToString, vbNewLine, StringSplitOptions.None)
             ' Only one part means the account had no ledger match during the load.
-            If Dzielik.Length > 1 Then
-                If Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(1).Trim <> "" Then
+            If Czesci.Length > 1 Then
+                If Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(1).Trim <> "" Then
                     Status = 2
-                ElseIf Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(1).Trim = "" Then
+                ElseIf Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(1).Trim = "" Then
                     Status = 1
                 Else
                     Status = 0
                 End If
             Else
-                If Dzielik(0).Trim.ToUpper <> "" Then
+                If Czesci(0).Trim.ToUpper <> "" Then
                     Status = JK_MAX(1, Status)
                 Else
                     Status = JK_MAX(0, Status)
                 End If
             End If
             If Status < 2 Then
-                Dzielik = JK_Split(TPK("Typ_konta").ToString, vbNewLine, StringSplitOptions.None)
-                If Dzielik.Length > 1 Then
-                    If Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(1).Trim <> "" Then
+                Czesci = JK_Split(TPK("Typ_konta").ToString, vbNewLine, StringSplitOptions.None)
+                If Czesci.Length > 1 Then
+                    If Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(1).Trim <> "" Then
                         Status = 2
-                    ElseIf Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(1).Trim = "" Then
+                    ElseIf Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(1).Trim = "" Then
                         Status = 1
                     Else
                         Status = JK_MAX(0, Status)
                     End If
                 Else
-                    If Dzielik(0).Trim.ToUpper <> "" Then
+                    If Czesci(0).Trim.ToUpper <> "" Then
                         Status = JK_MAX(1, Status)
                     Else
                         Status = JK_MAX(0, Status)
@@ -283,19 +283,19 @@ Public Module PlanKont
                 End If
             End If
             If Status < 2 Then
-                Dzielik = JK_Split(TPK("Slownik").ToString, vbNewLine, StringSplitOptions.None)
-                If Dzielik.Length > 1 Then
+                Czesci = JK_Split(TPK("Slownik").ToString, vbNewLine, StringSplitOptions.None)
+                If Czesci.Length > 1 Then
                     ' Unlike name and type, this checks part 0 for emptiness. A sub-ledger value
                     ' written by the load has an empty part 0, so a difference gives 1.
-                    If Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(0).Trim <> "" Then
+                    If Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(0).Trim <> "" Then
                         Status = 2
-                    ElseIf Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper And Dzielik(0).Trim = "" Then
+                    ElseIf Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper And Czesci(0).Trim = "" Then
                         Status = 1
                     Else
                         Status = JK_MAX(0, Status)
                     End If
                 Else
-                    If Dzielik(0).Trim.ToUpper <> "" Then
+                    If Czesci(0).Trim.ToUpper <> "" Then
                         Status = JK_MAX(1, Status)
                     Else
                         Status = JK_MAX(0, Status)
@@ -303,16 +303,16 @@ Public Module PlanKont
                 End If
             End If
             If Status < 2 Then
-                Dzielik = JK_Split(TPK("Rozrachunkowe").ToString, vbNewLine, StringSplitOptions.None)
-                If Dzielik.Length > 1 Then
+                Czesci = JK_Split(TPK("Rozrachunkowe").ToString, vbNewLine, StringSplitOptions.None)
+                If Czesci.Length > 1 Then
                     ' For the settlement flag, any difference between the parts counts as 2.
-                    If Dzielik(0).Trim.ToUpper <> Dzielik(1).Trim.ToUpper Then
+                    If Czesci(0).Trim.ToUpper <> Czesci(1).Trim.ToUpper Then
                         Status = 2
                     Else
                         Status = JK_MAX(0, Status)
                     End If
                 Else
-                    If Dzielik(0).Trim.ToUpper <> "" Then
+                    If Czesci(0).Trim.ToUpper <> "" Then
                         Status = JK_MAX(1, Status)
                     Else
                         Status = JK_MAX(0, Status)

@@ -20,20 +20,18 @@ Module ZapisyKsiegowe
     ''' </summary>
     Function Wczytaj_ZK() As String
         Dim ret_message As String = "Brak danych."
-        Dim ci As String = ""
+        Dim ConnectionString As String = ""
         Dim bazadanych As String = ""
-        Dim serwer As String = ""
 
         ' Takes everything after "Initial Catalog=" in Connection_Baza. The connection string must
         ' contain that text, because InStr returns 0 without it and Mid then throws.
         bazadanych = Mid(Connection_Baza.ConnectionString, InStr(Connection_Baza.ConnectionString, "Initial Catalog=")).Replace("Initial Catalog=", "")
-        serwer = bazadanych
         ' Keeps the part up to the first ";". For "Initial Catalog=Db1;User ID=x" the result is
         ' "Db1".
-        bazadanych = serwer.Split(";")(0)
+        bazadanych = bazadanych.Split(";")(0)
         ' Builds a separate connection: the database comes from Connection_Baza, while the server,
         ' credentials and timeout come from the _Serwer settings.
-        ci = "Data Source=" & _Serwer & ";Initial Catalog=" & bazadanych & ";" & IIf(_Serwer_Integrated_Security, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" & _Serwer_Haslo).ToString & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
+        ConnectionString = "Data Source=" & _Serwer & ";Initial Catalog=" & bazadanych & ";" & IIf(_Serwer_Integrated_Security, "Integrated Security=True", "user id=" & _Serwer_User & ";password=" & _Serwer_Haslo).ToString & ";Connection Timeout=" & _Serwer_SQL_CommandTimeout
 
         Form1.DGV_ZK.Visible = False
         Form1.DGV_ZK_Nag.Visible = False
@@ -53,11 +51,10 @@ Module ZapisyKsiegowe
                     SendMessage(Form1.DGV_ZK_Nag.Handle, WM_SETREDRAW, 0, 0)
                     My.Application.DoEvents()
 
-                    Dim i2zk As Integer = 0
-                    Dim NieWczytanychzapisyNag As New List(Of JK_JPK_KR_Class.KontoZapisNag_Class)
-                    Dim NieWczytanychzapisyNag_lista As JK_JPK_KR_Class.KontoZapisNag_Class = Nothing
-                    For Each NieWczytanychzapisyNag_lista In JK_JPK_KR.KontaZapisyNag
-                        NieWczytanychzapisyNag.Add(NieWczytanychzapisyNag_lista)
+                    Dim ZapisyNag As New List(Of JK_JPK_KR_Class.KontoZapisNag_Class)
+                    Dim ZapisNag As JK_JPK_KR_Class.KontoZapisNag_Class = Nothing
+                    For Each ZapisNag In JK_JPK_KR.KontaZapisyNag
+                        ZapisyNag.Add(ZapisNag)
                     Next
 
                     ' Empties the whole staging table, so any earlier import is discarded before
@@ -68,54 +65,49 @@ Module ZapisyKsiegowe
                     Dim dt_zkn As DataTable = Tabela_Select("*", "dbo.JK_JPK_KR_ZK_Nag", "", "", False, 0)
                     My.Application.DoEvents()
                     Dim i_zkn As Integer = 0
-                    Dim i_zkn_all As Integer = NieWczytanychzapisyNag.Count
-                    Using sqlpolaczenie5 As New SqlClient.SqlConnection(ci)
-                        sqlpolaczenie5.Open()
-                        Dim SqlCommand5 As New SqlClient.SqlCommand("", sqlpolaczenie5)
-                        Dim stringb5 As New Text.StringBuilder
-                        Dim sbint5 As Integer = 0
-                        Dim row5 As DataRow
+                    Dim i_zkn_all As Integer = ZapisyNag.Count
+                    Using sqlpolaczenie_Nag As New SqlClient.SqlConnection(ConnectionString)
+                        sqlpolaczenie_Nag.Open()
+                        Dim SqlCommand_Nag As New SqlClient.SqlCommand("", sqlpolaczenie_Nag)
+                        Dim SB_Nag As New Text.StringBuilder
+                        Dim Licznik_SB_Nag As Integer = 0
+                        Dim wiersz_Nag As DataRow
                         dt_zkn.BeginLoadData()
-                        For Each lista5 In NieWczytanychzapisyNag
+                        For Each element_Nag In ZapisyNag
                             Try
-                                NieWczytanychzapisyNag_lista = lista5
-                                row5 = dt_zkn.NewRow
+                                ZapisNag = element_Nag
+                                wiersz_Nag = dt_zkn.NewRow
                                 i_zkn += 1
                                 Form1.TSL_Status.Text = "Wczytuję zapis nagłówka " & i_zkn & " z " & i_zkn_all
                                 ' Lp is a 1-based counter in list order. It also advances for
                                 ' headers whose insert fails.
-                                row5("Lp") = i_zkn
-                                row5("LpZapisuDziennika") = NieWczytanychzapisyNag_lista.LpZapisuDziennika
-                                row5("NrZapisuDziennika") = NieWczytanychzapisyNag_lista.NrZapisuDziennika
-                                row5("OpisDziennika") = NieWczytanychzapisyNag_lista.OpisDziennika
-                                row5("NrDowoduKsiegowego") = NieWczytanychzapisyNag_lista.NrDowoduKsiegowego
-                                row5("RodzajDowodu") = NieWczytanychzapisyNag_lista.RodzajDowodu
-                                row5("DataOperacji") = NieWczytanychzapisyNag_lista.DataOperacji
-                                row5("DataDowodu") = NieWczytanychzapisyNag_lista.DataDowodu
-                                row5("DataKsiegowania") = NieWczytanychzapisyNag_lista.DataKsiegowania
-                                row5("DziennikKwotaOperacji") = NieWczytanychzapisyNag_lista.DziennikKwotaOperacji
-                                row5("OpisOperacji") = NieWczytanychzapisyNag_lista.OpisOperacji
-                                row5("KodOperatora") = NieWczytanychzapisyNag_lista.KodOperatora
-                                i2zk = 0
-                                Select Case i2zk
-                                    Case 2
-                                    Case 1
-                                End Select
-                                stringb5.Append(vbCrLf & "INSERT INTO dbo.JK_JPK_KR_ZK_Nag (  Lp, LpZapisuDziennika, NrZapisuDziennika, OpisDziennika, NrDowoduKsiegowego, RodzajDowodu, DataOperacji, DataDowodu, DataKsiegowania, DziennikKwotaOperacji, OpisOperacji, KodOperatora) ")
+                                wiersz_Nag("Lp") = i_zkn
+                                wiersz_Nag("LpZapisuDziennika") = ZapisNag.LpZapisuDziennika
+                                wiersz_Nag("NrZapisuDziennika") = ZapisNag.NrZapisuDziennika
+                                wiersz_Nag("OpisDziennika") = ZapisNag.OpisDziennika
+                                wiersz_Nag("NrDowoduKsiegowego") = ZapisNag.NrDowoduKsiegowego
+                                wiersz_Nag("RodzajDowodu") = ZapisNag.RodzajDowodu
+                                wiersz_Nag("DataOperacji") = ZapisNag.DataOperacji
+                                wiersz_Nag("DataDowodu") = ZapisNag.DataDowodu
+                                wiersz_Nag("DataKsiegowania") = ZapisNag.DataKsiegowania
+                                wiersz_Nag("DziennikKwotaOperacji") = ZapisNag.DziennikKwotaOperacji
+                                wiersz_Nag("OpisOperacji") = ZapisNag.OpisOperacji
+                                wiersz_Nag("KodOperatora") = ZapisNag.KodOperatora
+                                SB_Nag.Append(vbCrLf & "INSERT INTO dbo.JK_JPK_KR_ZK_Nag (  Lp, LpZapisuDziennika, NrZapisuDziennika, OpisDziennika, NrDowoduKsiegowego, RodzajDowodu, DataOperacji, DataDowodu, DataKsiegowania, DziennikKwotaOperacji, OpisOperacji, KodOperatora) ")
                                 ' Text values double their single quotes. Dates go out as
                                 ' yyyy-MM-dd. The amount is unquoted, with its comma turned into a
                                 ' dot, so "1234,56" becomes 1234.56.
-                                stringb5.Append(" VALUES( '" & row5("Lp") & "'," & "'" & row5("LpZapisuDziennika").ToString.Replace("'", "''") & "'," & "'" & row5("NrZapisuDziennika").ToString.Replace("'", "''") & "'," & "'" & row5("OpisDziennika").ToString.Replace("'", "''") & "'," & "'" & row5("NrDowoduKsiegowego").ToString.Replace("'", "''") & "'," & "'" & row5("RodzajDowodu").ToString.Replace("'", "''") & "'," & "'" & Format(row5("DataOperacji"), "yyyy-MM-dd") & "'," & "'" & Format(row5("DataDowodu"), "yyyy-MM-dd") & "'," & "'" & Format(row5("DataKsiegowania"), "yyyy-MM-dd") & "'," & row5("DziennikKwotaOperacji").ToString.Replace(",", ".") & "," & "'" & row5("OpisOperacji").ToString.Replace("'", "''") & "'," & "'" & row5("KodOperatora").ToString.Replace("'", "''") & "'" & " )")
-                                sbint5 += 1
+                                SB_Nag.Append(" VALUES( '" & wiersz_Nag("Lp") & "'," & "'" & wiersz_Nag("LpZapisuDziennika").ToString.Replace("'", "''") & "'," & "'" & wiersz_Nag("NrZapisuDziennika").ToString.Replace("'", "''") & "'," & "'" & wiersz_Nag("OpisDziennika").ToString.Replace("'", "''") & "'," & "'" & wiersz_Nag("NrDowoduKsiegowego").ToString.Replace("'", "''") & "'," & "'" & wiersz_Nag("RodzajDowodu").ToString.Replace("'", "''") & "'," & "'" & Format(wiersz_Nag("DataOperacji"), "yyyy-MM-dd") & "'," & "'" & Format(wiersz_Nag("DataDowodu"), "yyyy-MM-dd") & "'," & "'" & Format(wiersz_Nag("DataKsiegowania"), "yyyy-MM-dd") & "'," & wiersz_Nag("DziennikKwotaOperacji").ToString.Replace(",", ".") & "," & "'" & wiersz_Nag("OpisOperacji").ToString.Replace("'", "''") & "'," & "'" & wiersz_Nag("KodOperatora").ToString.Replace("'", "''") & "'" & " )")
+                                Licznik_SB_Nag += 1
                                 ' Sends 100 INSERT statements as one command. For example, 250
                                 ' headers go out as 100, 100, then 50 in the flush after the loop.
                                 ' The batch is cleared before it runs, so a failing batch is not
                                 ' sent again with the next rows.
-                                If sbint5 >= 100 Then
-                                    SqlCommand5.CommandText = stringb5.ToString
-                                    stringb5 = New Text.StringBuilder
-                                    sbint5 = 0
-                                    SqlCommand5.ExecuteScalar()
+                                If Licznik_SB_Nag >= 100 Then
+                                    SqlCommand_Nag.CommandText = SB_Nag.ToString
+                                    SB_Nag = New Text.StringBuilder
+                                    Licznik_SB_Nag = 0
+                                    SqlCommand_Nag.ExecuteScalar()
                                 End If
                             Catch ex As Exception
                                 oo()
@@ -127,9 +119,9 @@ Module ZapisyKsiegowe
                             If Licznik_Application_DoEvents > 100 Then My.Application.DoEvents() : Licznik_Application_DoEvents = 0 Else Licznik_Application_DoEvents += 1
                         Next
                         ' Sends the last partial batch.
-                        If sbint5 > 0 Then
-                            SqlCommand5.CommandText = stringb5.ToString
-                            SqlCommand5.ExecuteScalar()
+                        If Licznik_SB_Nag > 0 Then
+                            SqlCommand_Nag.CommandText = SB_Nag.ToString
+                            SqlCommand_Nag.ExecuteScalar()
                         End If
                         dt_zkn.EndLoadData()
                         dt_zkn.AcceptChanges()
@@ -172,116 +164,112 @@ Module ZapisyKsiegowe
                     My.Application.DoEvents()
 
                     'ZAPIS-Y KSIĘGOWE    POZYCJE... POZYCJE ZAPISU W DZIENNIKU OPERACJI KSIĘGOWEJ
-                    Dim i3zk As Integer = 0
-                    Dim ZapisPozycje_lista3 As JK_JPK_KR_Class.KontoZapisPozycje_Class = Nothing
-                    Dim ZapisPozycje_dictionary3 As Dictionary(Of String, JK_JPK_KR_Class.KontoZapisPozycje_Class) = New Dictionary(Of String, JK_JPK_KR_Class.KontoZapisPozycje_Class)
-                    For Each ZapisPozycje_lista3 In JK_JPK_KR.KontoZapisPozycje
+                    Dim ZapisPozycja As JK_JPK_KR_Class.KontoZapisPozycje_Class = Nothing
+                    Dim ZapisPozycje_dictionary As Dictionary(Of String, JK_JPK_KR_Class.KontoZapisPozycje_Class) = New Dictionary(Of String, JK_JPK_KR_Class.KontoZapisPozycje_Class)
+                    For Each ZapisPozycja In JK_JPK_KR.KontoZapisPozycje
                         ' The key is NrZapisu plus LpZapisu padded to 5 digits, so "X_00002" sorts
                         ' before "X_00010". A duplicate key throws and ends the line-item load
                         ' with "Błąd!". An LpZapisu above 99999 gets more digits and no longer
                         ' sorts in number order.
-                        ZapisPozycje_dictionary3.Add(ZapisPozycje_lista3.NrZapisu & "_" & Format(ZapisPozycje_lista3.LpZapisu, "00000"), ZapisPozycje_lista3)
+                        ZapisPozycje_dictionary.Add(ZapisPozycja.NrZapisu & "_" & Format(ZapisPozycja.LpZapisu, "00000"), ZapisPozycja)
                     Next
                     ' Sorts by key and rebuilds the dictionary. The insert loop walks it in that
                     ' sorted order, which sets Lp.
-                    ZapisPozycje_dictionary3 = ZapisPozycje_dictionary3.OrderBy(Function(entry) entry.Key).ToDictionary(Function(pair) pair.Key, Function(pair) pair.Value)
+                    ZapisPozycje_dictionary = ZapisPozycje_dictionary.OrderBy(Function(entry) entry.Key).ToDictionary(Function(pair) pair.Key, Function(pair) pair.Value)
 
                     ' Empties the whole line-item staging table before loading.
                     Tabela_WykonajPolecenie("delete from dbo.JK_JPK_KR_ZK", False, 0)
                     Dim dt_zk As DataTable = Tabela_Select("*", "dbo.JK_JPK_KR_ZK", "", "", False, 0)
                     My.Application.DoEvents()
                     Dim i_zk As Integer = 0
-                    Dim i_zk_all As Integer = ZapisPozycje_dictionary3.Count
+                    Dim i_zk_all As Integer = ZapisPozycje_dictionary.Count
 
-                    Using sqlpolaczenie As New SqlClient.SqlConnection(ci)
+                    Using sqlpolaczenie As New SqlClient.SqlConnection(ConnectionString)
                         sqlpolaczenie.Open()
-                        Dim SqlCommand4 As New SqlClient.SqlCommand("", sqlpolaczenie)
-                        Dim cc0 As String = ""
-                        Dim sbint4 As Integer = 0
-                        Dim row4 As DataRow
+                        Dim SqlCommand_ZK As New SqlClient.SqlCommand("", sqlpolaczenie)
+                        Dim SQL_ZK As String = ""
+                        Dim Licznik_SQL_ZK As Integer = 0
+                        Dim wiersz_ZK As DataRow
                         dt_zk.BeginLoadData()
-                        For Each l3 In ZapisPozycje_dictionary3
+                        For Each element In ZapisPozycje_dictionary
                             Try
-                                ZapisPozycje_lista3 = l3.Value
-                                row4 = dt_zk.NewRow
+                                ZapisPozycja = element.Value
+                                wiersz_ZK = dt_zk.NewRow
                                 i_zk += 1
                                 Form1.TSL_Status.Text = "Wczytuję zapis pozycji " & i_zk & " z " & i_zk_all
-                                row4("Lp") = i_zk
-                                row4("LpZapisu") = ZapisPozycje_lista3.LpZapisu
-                                row4("NrZapisu") = ZapisPozycje_lista3.NrZapisu
+                                wiersz_ZK("Lp") = i_zk
+                                wiersz_ZK("LpZapisu") = ZapisPozycja.LpZapisu
+                                wiersz_ZK("NrZapisu") = ZapisPozycja.NrZapisu
                                 ' Appending "" turns Nothing into an empty string, so the Trim
                                 ' checks below do not fail.
-                                row4("KodKontaWinien") = ZapisPozycje_lista3.KodKontaWinien & ""
-                                row4("KwotaWinien") = ZapisPozycje_lista3.KwotaWinien
-                                row4("KwotaWinienWaluta") = ZapisPozycje_lista3.KwotaWinienWaluta
-                                row4("KodWalutyWinien") = ZapisPozycje_lista3.KodWalutyWinien
-                                row4("OpisZapisuWinien") = ZapisPozycje_lista3.OpisZapisuWinien
-                                row4("KodKontaMa") = ZapisPozycje_lista3.KodKontaMa & ""
-                                row4("KwotaMa") = ZapisPozycje_lista3.KwotaMa
-                                row4("KwotaMaWaluta") = ZapisPozycje_lista3.KwotaMaWaluta
-                                row4("KodWalutyMa") = ZapisPozycje_lista3.KodWalutyMa
-                                row4("OpisZapisuMa") = ZapisPozycje_lista3.OpisZapisuMa
+                                wiersz_ZK("KodKontaWinien") = ZapisPozycja.KodKontaWinien & ""
+                                wiersz_ZK("KwotaWinien") = ZapisPozycja.KwotaWinien
+                                wiersz_ZK("KwotaWinienWaluta") = ZapisPozycja.KwotaWinienWaluta
+                                wiersz_ZK("KodWalutyWinien") = ZapisPozycja.KodWalutyWinien
+                                wiersz_ZK("OpisZapisuWinien") = ZapisPozycja.OpisZapisuWinien
+                                wiersz_ZK("KodKontaMa") = ZapisPozycja.KodKontaMa & ""
+                                wiersz_ZK("KwotaMa") = ZapisPozycja.KwotaMa
+                                wiersz_ZK("KwotaMaWaluta") = ZapisPozycja.KwotaMaWaluta
+                                wiersz_ZK("KodWalutyMa") = ZapisPozycja.KodWalutyMa
+                                wiersz_ZK("OpisZapisuMa") = ZapisPozycja.OpisZapisuMa
 
                                 'sprawdzmimy czy znajdziemy Konto 
-                                Dim kpr() As DataRow
+                                Dim znalezioneKonta() As DataRow
                                 ' Status: 0 means both accounts were found and match. 1 goes
                                 ' through JK_MAX when an account is not in the chart. 2 is set
                                 ' directly when the found Acc_Numer differs from the code after
                                 ' Trim and ToUpper.
-                                Dim myprz_0 As Integer = 0
-                                If Not row4("KodKontaWinien").ToString.Trim.ToUpper = "" Then
-                                    kpr = dt_kpk.Select(" Acc_Numer = '" & ZapisPozycje_lista3.KodKontaWinien.ToUpper.Replace("'", "''") & "' ")
-                                    If kpr.Length > 0 Then
-                                        If Not row4("KodKontaWinien").ToString.Trim.ToUpper = "" And Not row4("KodKontaWinien").ToString.Trim.ToUpper = kpr(0)("Acc_Numer").ToString.Trim.ToUpper Then
-                                            myprz_0 = 2
+                                Dim Status As Integer = 0
+                                If Not wiersz_ZK("KodKontaWinien").ToString.Trim.ToUpper = "" Then
+                                    znalezioneKonta = dt_kpk.Select(" Acc_Numer = '" & ZapisPozycja.KodKontaWinien.ToUpper.Replace("'", "''") & "' ")
+                                    If znalezioneKonta.Length > 0 Then
+                                        If Not wiersz_ZK("KodKontaWinien").ToString.Trim.ToUpper = "" And Not wiersz_ZK("KodKontaWinien").ToString.Trim.ToUpper = znalezioneKonta(0)("Acc_Numer").ToString.Trim.ToUpper Then
+                                            Status = 2
                                         End If
                                         ' Puts the ERP account on a new line of the same cell, and
                                         ' this combined text is what gets inserted. For example,
                                         ' "201-1" becomes "201-1" CRLF "201-1".
-                                        row4("KodKontaWinien") = row4("KodKontaWinien") & vbCrLf & kpr(0)("Acc_Numer")
+                                        wiersz_ZK("KodKontaWinien") = wiersz_ZK("KodKontaWinien") & vbCrLf & znalezioneKonta(0)("Acc_Numer")
                                     Else
-                                        myprz_0 = JK_MAX(1, myprz_0)
+                                        Status = JK_MAX(1, Status)
                                     End If
                                 End If
 
-                                If Not row4("KodKontaMa").ToString.Trim.ToUpper = "" Then
-                                    kpr = dt_kpk.Select(" Acc_Numer = '" & ZapisPozycje_lista3.KodKontaMa.ToUpper.Replace("'", "''") & "' ")
-                                    If kpr.Length > 0 Then
-                                        If Not row4("KodKontaMa").ToString.Trim.ToUpper = "" And Not row4("KodKontaMa").ToString.Trim.ToUpper = kpr(0)("Acc_Numer").ToString.Trim.ToUpper Then
-                                            myprz_0 = 2
+                                If Not wiersz_ZK("KodKontaMa").ToString.Trim.ToUpper = "" Then
+                                    znalezioneKonta = dt_kpk.Select(" Acc_Numer = '" & ZapisPozycja.KodKontaMa.ToUpper.Replace("'", "''") & "' ")
+                                    If znalezioneKonta.Length > 0 Then
+                                        If Not wiersz_ZK("KodKontaMa").ToString.Trim.ToUpper = "" And Not wiersz_ZK("KodKontaMa").ToString.Trim.ToUpper = znalezioneKonta(0)("Acc_Numer").ToString.Trim.ToUpper Then
+                                            Status = 2
                                         End If
                                         ' Same as for the debit side: the Ma cell keeps the
                                         ' imported code with the ERP account on a second line.
-                                        row4("KodKontaMa") = row4("KodKontaMa") & vbCrLf & kpr(0)("Acc_Numer")
+                                        wiersz_ZK("KodKontaMa") = wiersz_ZK("KodKontaMa") & vbCrLf & znalezioneKonta(0)("Acc_Numer")
                                     Else
-                                        myprz_0 = JK_MAX(1, myprz_0)
+                                        Status = JK_MAX(1, Status)
                                     End If
                                 End If
                                 'ściągnięcie Image
-                                Select Case myprz_0
+                                Select Case Status
                                     Case 2
-                                        row4("Image") = pImageByteArray_Uwaga
+                                        wiersz_ZK("Image") = pImageByteArray_Uwaga
                                     Case 1
-                                        row4("Image") = pImageByteArray_Dzwonek
+                                        wiersz_ZK("Image") = pImageByteArray_Dzwonek
                                     Case Else
-                                        row4("Image") = pImageByteArray_OK
+                                        wiersz_ZK("Image") = pImageByteArray_OK
                                 End Select
 
-                                Dim ddata(row4("Image").Length - 1) As Byte
-                                ddata = row4("Image")
-
-                                cc0 &= vbCrLf & "INSERT INTO dbo.JK_JPK_KR_ZK (  Lp, LpZapisu, NrZapisu, KodKontaWinien, KwotaWinien, KwotaWinienWaluta, KodWalutyWinien, OpisZapisuWinien, KodKontaMa, KwotaMa, KwotaMaWaluta, KodWalutyMa, OpisZapisuMa) "
+                                SQL_ZK &= vbCrLf & "INSERT INTO dbo.JK_JPK_KR_ZK (  Lp, LpZapisu, NrZapisu, KodKontaWinien, KwotaWinien, KwotaWinienWaluta, KodWalutyWinien, OpisZapisuWinien, KodKontaMa, KwotaMa, KwotaMaWaluta, KodWalutyMa, OpisZapisuMa) "
                                 ' LpZapisu and the four amounts go in unquoted, with commas turned
                                 ' into dots. Text values double their single quotes.
-                                cc0 &= " VALUES(  '" & row4("Lp") & "'," & row4("LpZapisu").ToString.Replace(",", ".") & "," & "'" & row4("NrZapisu").ToString.Replace("'", "''") & "'," & "'" & row4("KodKontaWinien").ToString.Replace("'", "''") & "'," & row4("KwotaWinien").ToString.Replace(",", ".") & "," & row4("KwotaWinienWaluta").ToString.Replace(",", ".") & "," & "'" & row4("KodWalutyWinien").ToString.Replace("'", "''") & "'," & "'" & row4("OpisZapisuWinien").ToString.Replace("'", "''") & "'," & "'" & row4("KodKontaMa").ToString.Replace("'", "''") & "'," & row4("KwotaMa").ToString.Replace(",", ".") & "," & row4("KwotaMaWaluta").ToString.Replace(",", ".") & "," & "'" & row4("KodWalutyMa").ToString.Replace("'", "''") & "'," & "'" & row4("OpisZapisuMa").ToString.Replace("'", "''") & "'" & " )"
-                                sbint4 += 1
+                                SQL_ZK &= " VALUES(  '" & wiersz_ZK("Lp") & "'," & wiersz_ZK("LpZapisu").ToString.Replace(",", ".") & "," & "'" & wiersz_ZK("NrZapisu").ToString.Replace("'", "''") & "'," & "'" & wiersz_ZK("KodKontaWinien").ToString.Replace("'", "''") & "'," & wiersz_ZK("KwotaWinien").ToString.Replace(",", ".") & "," & wiersz_ZK("KwotaWinienWaluta").ToString.Replace(",", ".") & "," & "'" & wiersz_ZK("KodWalutyWinien").ToString.Replace("'", "''") & "'," & "'" & wiersz_ZK("OpisZapisuWinien").ToString.Replace("'", "''") & "'," & "'" & wiersz_ZK("KodKontaMa").ToString.Replace("'", "''") & "'," & wiersz_ZK("KwotaMa").ToString.Replace(",", ".") & "," & wiersz_ZK("KwotaMaWaluta").ToString.Replace(",", ".") & "," & "'" & wiersz_ZK("KodWalutyMa").ToString.Replace("'", "''") & "'," & "'" & wiersz_ZK("OpisZapisuMa").ToString.Replace("'", "''") & "'" & " )"
+                                Licznik_SQL_ZK += 1
 
                                 ' Line items are sent 50 statements per command.
-                                If sbint4 >= 50 Then
-                                    SqlCommand4.CommandText = cc0
-                                    cc0 = ""
-                                    sbint4 = 0
-                                    SqlCommand4.ExecuteScalar()
+                                If Licznik_SQL_ZK >= 50 Then
+                                    SqlCommand_ZK.CommandText = SQL_ZK
+                                    SQL_ZK = ""
+                                    Licznik_SQL_ZK = 0
+                                    SqlCommand_ZK.ExecuteScalar()
                                 End If
 
                             Catch ex As Exception
@@ -294,9 +282,9 @@ Module ZapisyKsiegowe
                             If Licznik_Application_DoEvents > 50 Then My.Application.DoEvents() : Licznik_Application_DoEvents = 0 Else Licznik_Application_DoEvents += 1
                         Next
                         ' Sends the remaining statements that did not fill a batch of 50.
-                        If sbint4 > 0 Then
-                            SqlCommand4.CommandText = cc0
-                            SqlCommand4.ExecuteScalar()
+                        If Licznik_SQL_ZK > 0 Then
+                            SqlCommand_ZK.CommandText = SQL_ZK
+                            SqlCommand_ZK.ExecuteScalar()
                         End If
                         dt_zk.EndLoadData()
                         dt_zk.AcceptChanges()
